@@ -1,0 +1,59 @@
+Partial Class fMappings
+    Inherits System.Windows.Forms.Form
+
+
+    Friend WithEvents lblMapFieldsBetween As System.Windows.Forms.Label
+    Public WithEvents cmdSave As System.Windows.Forms.Button
+    Friend WithEvents cmdExit As System.Windows.Forms.Button
+    Friend WithEvents lblWarning As System.Windows.Forms.Label
+    Friend WithEvents tlpMain As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents txtSharePointListURL As System.Windows.Forms.TextBox
+    Friend WithEvents lblSelectListPublish As System.Windows.Forms.Label
+    Friend WithEvents cmdSharePointListURL As System.Windows.Forms.Button
+    Friend WithEvents cmdClearApp As System.Windows.Forms.Button
+    Friend WithEvents optCustomForm As System.Windows.Forms.RadioButton
+    Friend WithEvents optDefaultForm As System.Windows.Forms.RadioButton
+    Friend WithEvents optRetrieveFirstItem As System.Windows.Forms.RadioButton
+    Friend WithEvents lblFormCaption As System.Windows.Forms.Label
+    Friend WithEvents txtCurrentFolder As System.Windows.Forms.TextBox
+    Friend WithEvents lblForOutlookFolder As System.Windows.Forms.Label
+    Friend WithEvents PanelDefault As System.Windows.Forms.Panel
+    Friend WithEvents cmdLoadDefault As System.Windows.Forms.Button
+    Friend WithEvents cboPostMail As System.Windows.Forms.ComboBox
+    Friend WithEvents lblSelectMailorPost As System.Windows.Forms.Label
+    Friend WithEvents lblDefaultClass As System.Windows.Forms.Label
+    Friend WithEvents lblFormClass As System.Windows.Forms.Label
+    Friend WithEvents panelCustom As System.Windows.Forms.Panel
+    Friend WithEvents lblCustomFormEg As System.Windows.Forms.Label
+    Friend WithEvents lblSpecifyMessageClassForCustomForm As System.Windows.Forms.Label
+    Friend WithEvents txtMessageClass As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents lblCustomFormName As System.Windows.Forms.Label
+    Friend WithEvents cboClass As System.Windows.Forms.ComboBox
+    Friend WithEvents lblAvailableClass As System.Windows.Forms.Label
+    Friend WithEvents cmdRetrieve As System.Windows.Forms.Button
+    Friend WithEvents panelPostMail As System.Windows.Forms.Panel
+    Friend WithEvents tsCopyMappingFrom As System.Windows.Forms.ToolStrip
+    Friend WithEvents menuMapping As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents cmdCopyFromCommon As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmdCopyFromFolder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmdCopyListAndMappingFromCommon As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmdCopyListAndMappingFromFolder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FPS As FarPoint.Win.Spread.FpSpread
+    Friend WithEvents FPS_Sheet1 As FarPoint.Win.Spread.SheetView
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents lvTypes As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
+    Friend WithEvents lblOptional As System.Windows.Forms.Label
+    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents lblCustomFields As System.Windows.Forms.Label
+    Friend WithEvents cmdAutoCreateSPFields As System.Windows.Forms.Button
+    Friend WithEvents ctxFields As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents AllFieldsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ForTheFollowingFieldsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class
