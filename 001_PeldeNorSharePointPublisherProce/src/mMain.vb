@@ -487,7 +487,7 @@ L0:
 					End If
 				Else
 					blnModeUpdated = False
-					TmpID = MyItem.ToSharePoint(mSharePoint.SharePointActionMode.UPDATE_SHAREPOINT_LIST_ITEM, SharePointItemID, blnIsMailItem)
+					TmpID = MyItem.ToSharePoint(mSharePoint.SharePointActionMode.UpdateListItem, SharePointItemID, blnIsMailItem)
 
 					' An update that returns a different ID is reported like a newly created
 					' item.
