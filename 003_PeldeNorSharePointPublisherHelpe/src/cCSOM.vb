@@ -195,7 +195,7 @@ ERROR_HANDLER:
     Public Function ExecuteActionAgain(ByVal ErrorType As CSOMErrorType, Optional ByVal errDesc As String = "", Optional ByVal blnRepeatAction As Boolean = False) As Boolean
 10:     On Error GoTo ERROR_HANDLER
 20:     Dim rtrn As Boolean = False
-30:     If ErrorType <> CSOMErrorType.NoError And ErrorType <> CSOMErrorType.ListDontExist Then
+30:     If ErrorType <> CSOMErrorType.None And ErrorType <> CSOMErrorType.ListDontExist Then
 40:         If ErrorType = CSOMErrorType.WrongUserNamePassword Then
 50:             If InStr(UserName, "/") > 0 Or InStr(UserName, "\") > 0 Then
 60:                 UserName = fncGetOnlyUserNameFromLoginBox(UserName)
@@ -246,7 +246,7 @@ ERROR_HANDLER:
 510:            Return rtrn
 530:        End If
 540:        rtrn = False
-560:    ElseIf ErrorType = CSOMErrorType.NoError Then
+560:    ElseIf ErrorType = CSOMErrorType.None Then
 570:    Else
 580:    End If
 
@@ -1810,6 +1810,206 @@ ERROR_HANDLER:
 ERROR_HANDLER:
 320:    subGlobalErrorHandler(Err, Erl, "cCSOM.CreateNewList", "")
 330:    Err.Clear()
+
+    End Function
+    ''' <summary>
+    ''' The retry loop of GetListFields for the members below: on each attempt subQueue queues their
+    ''' work on the current context and one ExecuteQuery sends it with the current user. Returns False
+    ''' when the list does not exist or no further attempt is wanted.
+    ''' </summary>
+    Private Function ExecuteQueryAgainUntilDone(ByVal strCaller As String, ByVal subQueue As Action) As Boolean
+10:     On Error GoTo ERROR_HANDLER
+20:     Dim blnReadCredential As Boolean = False
+        Do While True
+            Err.Clear()
+            On Error Resume Next
+30:         web = context.Web
+40:         subQueue()
+50:         context.Load(web.CurrentUser)
+60:         context.ExecuteQuery()
+
+70:         If Err.Number = 0 Then
+80:             blnValidContext = True
+90:             If blnReadCredential Then
+100:                SaveCredential(Url)
+110:            End If
+120:            SaveCurrentUserInfoToRegistry(web.CurrentUser)
+130:            Return True
+140:        End If
+            Dim strErrDesc As String
+150:        strErrDesc = Err.Description & " (" & strCaller & " = " & Erl() & ") "
+            Dim CSOMErrorType As CSOMErrorType
+160:        CSOMErrorType = GetErrorType(Err)
+170:        If CSOMErrorType = CSOMErrorType.ListDontExist Then
+180:            Err.Clear()
+190:            Return False
+200:        End If
+210:        blnValidContext = False
+220:        If Not ExecuteActionAgain(CSOMErrorType, strErrDesc, blnReadCredential) Then
+230:            Return False
+240:        End If
+250:        blnReadCredential = True
+260:        Err.Clear()
+270:        Call AuthenticateCredential(, False)
+        Loop
+ERROR_HANDLER:
+280:    subGlobalErrorHandler(Err, Erl, "cCSOM." & strCaller, "")
+
+    End Function
+    ''' <summary>
+    ''' The list by its id when strList holds one, else by its title, as the members above find it.
+    ''' </summary>
+    Private Function GetListByIDOrTitle(ByVal strList As String) As List
+        Dim objGUID As Guid
+        If Guid.TryParse(strList, objGUID) Then
+            Return context.Web.Lists.GetById(objGUID)
+        End If
+        Return context.Web.Lists.GetByTitle(strList)
+    End Function
+    Private Sub QueueWebSite()
+        context.Load(web)
+        context.Load(web.Webs)
+        context.Load(web.Lists)
+    End Sub
+    ''' <summary>
+    ''' Loads the item's attachments as files of the server (with their contents when blnDownloadFiles)
+    ''' into dicFiles and dicStreams, keyed by server-relative address. False when the item could not
+    ''' be read.
+    ''' </summary>
+    Private Function LoadAttachmentFiles(ByVal strList As String, ByVal itemID As Integer, ByVal blnDownloadFiles As Boolean _
+    , ByVal dicFiles As Dictionary(Of String, Client.File), ByVal dicStreams As Dictionary(Of String, ClientResult(Of Stream))) As Boolean
+        Dim colAttachments As AttachmentCollection = Nothing
+        Dim blnRead As Boolean = ExecuteQueryAgainUntilDone("GetAttachmentsFromListItem", Sub()
+                                                                                              colAttachments = GetListByIDOrTitle(strList).GetItemById(itemID).AttachmentFiles
+                                                                                              context.Load(colAttachments)
+                                                                                          End Sub)
+        If Not blnRead Then
+            Return False
+        End If
+        ' Sizes and contents are the files' own, asked for once the attachments' addresses are known.
+        Return ExecuteQueryAgainUntilDone("GetAttachmentsFromListItem", Sub()
+                                                                            dicFiles.Clear()
+                                                                            dicStreams.Clear()
+                                                                            For Each objAttachment As Client.Attachment In colAttachments
+                                                                                dicFiles.Add(objAttachment.ServerRelativeUrl, web.GetFileByServerRelativeUrl(objAttachment.ServerRelativeUrl))
+                                                                                context.Load(dicFiles(objAttachment.ServerRelativeUrl))
+                                                                                If blnDownloadFiles Then
+                                                                                    dicStreams.Add(objAttachment.ServerRelativeUrl, dicFiles(objAttachment.ServerRelativeUrl).OpenBinaryStream())
+                                                                                End If
+                                                                            Next
+                                                                        End Sub)
+    End Function
+    ''' <summary>
+    ''' Fills dicSubSites with the site itself (when blnAddParentSite) followed by its sub-sites, and
+    ''' dicLists with its lists that pass the intListType filter of LoadListsToDictionary. webGUID
+    ''' receives the site's id in "B" format. False when the site could not be read.
+    ''' </summary>
+    Public Function GetWebSite(ByRef dicSubSites As Dictionary(Of String, cField), ByRef dicLists As Dictionary(Of String, cField), ByVal blnAddParentSite As Boolean _
+    , ByRef webGUID As String, Optional ByVal intListType As Integer = 0) As Boolean
+10:     On Error GoTo ERROR_HANDLER
+20:     If Not ExecuteQueryAgainUntilDone("GetWebSite", AddressOf QueueWebSite) Then
+30:         Return False
+        End If
+40:     webGUID = web.Id.ToString("B")
+50:     If blnAddParentSite Then
+60:         Dim objFourField As New cField
+70:         objFourField.sName = web.Title
+80:         objFourField.sURL = fncClearEndSlash(Url)
+90:         dicSubSites.Add(objFourField.sURL, objFourField)
+100:    End If
+110:    LoadSubSitesToDictionary(web.Webs, dicSubSites)
+120:    LoadListsToDictionary(web.Lists, dicLists, intListType)
+130:    Return True
+ERROR_HANDLER:
+140:    subGlobalErrorHandler(Err, Erl, "cCSOM.GetWebSite", "")
+
+    End Function
+    ''' <summary>
+    ''' The item's attachments keyed by FileUrl (their full address), with their sizes. With
+    ''' blnDownloadFiles each is also saved into strDownloadedAttachmentFolder, a new temporary folder
+    ''' when that is empty, and FileLocalPath names the copy. Nothing when the item cannot be read.
+    ''' </summary>
+    Public Function GetAttachmentsFromListItem(ByVal strList As String, ByVal itemID As Integer, ByVal blnDownloadFiles As Boolean _
+    , ByRef strDownloadedAttachmentFolder As String) As Dictionary(Of String, SharePointAttachment)
+10:     On Error GoTo ERROR_HANDLER
+20:     Dim dicFiles As New Dictionary(Of String, Client.File)
+30:     Dim dicStreams As New Dictionary(Of String, ClientResult(Of Stream))
+40:     If Not LoadAttachmentFiles(strList, itemID, blnDownloadFiles, dicFiles, dicStreams) Then
+90:         Return Nothing
+        End If
+100:    If blnDownloadFiles And strDownloadedAttachmentFolder = "" Then
+110:        strDownloadedAttachmentFolder = fncClearEndSlash(My.Computer.FileSystem.SpecialDirectories.Temp) & "\" & GenerateRandomString(7)
+120:    End If
+130:    Dim dicAttachments As New Dictionary(Of String, SharePointAttachment)
+140:    For Each strServerRelativeUrl As String In dicFiles.Keys
+150:        Dim objAttachment As New SharePointAttachment
+160:        objAttachment.ServerRelativeUrl = strServerRelativeUrl
+170:        objAttachment.FileUrl = fncClearEndSlash(GetRootSiteURL(Url)) & strServerRelativeUrl
+180:        objAttachment.FileSize = dicFiles(strServerRelativeUrl).Length
+190:        If blnDownloadFiles Then
+200:            My.Computer.FileSystem.CreateDirectory(strDownloadedAttachmentFolder)
+210:            objAttachment.FileLocalPath = fncClearEndSlash(strDownloadedAttachmentFolder) & "\" & fncGetFileName(strServerRelativeUrl)
+220:            Using objLocalFile As New FileStream(objAttachment.FileLocalPath, FileMode.Create)
+230:                dicStreams(strServerRelativeUrl).Value.CopyTo(objLocalFile)
+240:            End Using
+250:        End If
+260:        dicAttachments.Add(objAttachment.FileUrl, objAttachment)
+270:    Next
+280:    Return dicAttachments
+ERROR_HANDLER:
+290:    subGlobalErrorHandler(Err, Erl, "cCSOM.GetAttachmentsFromListItem", "")
+
+    End Function
+    ''' <summary>
+    ''' Deletes the item's attachments of the files named in FieldName, in one query.
+    ''' </summary>
+    Public Sub DeleteAttachmentsFromListItem(ByVal ListID As String, ByVal itemID As Integer, ByVal dictAttachmentsToRemove As Dictionary(Of String, cNameValuePair))
+        DeleteAttachmentFiles(ListID, itemID, dictAttachmentsToRemove.Values.Select(Function(objAttachment) CStr(objAttachment.FieldName)).ToList())
+    End Sub
+    ''' <summary>
+    ''' Deletes the item's attachments at the FileUrl addresses, in one query.
+    ''' </summary>
+    Public Sub DeleteAttachmentsFromListItem(ByVal ListID As String, ByVal itemID As Integer, ByVal dictAttachmentsToRemove As Dictionary(Of String, SharePointAttachment))
+        DeleteAttachmentFiles(ListID, itemID, dictAttachmentsToRemove.Values.Select(Function(objAttachment) fncGetFileName(objAttachment.FileUrl)).ToList())
+    End Sub
+    Private Sub DeleteAttachmentFiles(ByVal strList As String, ByVal itemID As Integer, ByVal colFileNames As List(Of String))
+        ExecuteQueryAgainUntilDone("DeleteAttachmentsFromListItem", Sub()
+                                                                        Dim objItem As ListItem = GetListByIDOrTitle(strList).GetItemById(itemID)
+                                                                        For Each strFileName As String In colFileNames
+                                                                            objItem.AttachmentFiles.GetByFileName(strFileName).DeleteObject()
+                                                                        Next
+                                                                    End Sub)
+    End Sub
+    ''' <summary>
+    ''' The way back from a published body: with blnDownloadImages, each image attachment of the item
+    ''' that strLocalBody shows by its address is downloaded, the address in the body becomes "cid:"
+    ''' and the file name, the file joins dicAttachments with that CID, and dicImagesTempPaths maps
+    ''' the address to the downloaded file. Returns the body.
+    ''' </summary>
+    Public Function DownloadImagesFromListItem(ByVal strList As String, ByVal itemID As Integer, ByVal strLocalBody As String _
+    , ByRef dicAttachments As Dictionary(Of String, cNameValuePair), ByRef dicImagesTempPaths As Dictionary(Of String, String), ByVal blnDownloadImages As Boolean) As String
+10:     On Error GoTo ERROR_HANDLER
+20:     Dim strBody As String = strLocalBody
+30:     If blnDownloadImages Then
+40:         Dim dicFiles As Dictionary(Of String, SharePointAttachment) = GetAttachmentsFromListItem(strList, itemID, True, "")
+50:         If Not dicFiles Is Nothing Then
+60:             For Each objFile As SharePointAttachment In dicFiles.Values
+70:                 If IsImageFile(objFile.FileLocalPath) And InStr(strBody, objFile.FileUrl, CompareMethod.Text) > 0 Then
+80:                     Dim objImage As New cNameValuePair
+90:                     objImage.FieldName = fncGetFileName(objFile.FileLocalPath)
+100:                    objImage.FieldValue = objFile.FileLocalPath
+110:                    objImage.CID = objImage.FieldName
+120:                    objImage.Size = objFile.FileSize
+130:                    strBody = Replace(strBody, objFile.FileUrl, "cid:" & objImage.CID, , , CompareMethod.Text)
+140:                    dicImagesTempPaths(objFile.FileUrl) = objFile.FileLocalPath
+150:                    dicAttachments(LCase(objImage.FieldName)) = objImage
+160:                End If
+170:            Next
+180:        End If
+190:    End If
+200:    Return strBody
+ERROR_HANDLER:
+210:    subGlobalErrorHandler(Err, Erl, "cCSOM.DownloadImagesFromListItem", "")
 
     End Function
 End Class

@@ -804,7 +804,7 @@ L1:
         Dim strIcon As String = ""
 
         Select Case SharePointListType
-			Case enSharePointListType.CustomList
+			Case enSharePointListType.GenericList
 				strIcon = "list"
 			Case enSharePointListType.IssueTracking
 				strIcon = "issue"

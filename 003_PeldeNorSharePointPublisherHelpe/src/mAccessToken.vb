@@ -20,6 +20,15 @@ Module mAccessToken
     Dim _accessToken As String
 
     Public blnTriedAccessToken As Boolean = False
+
+    ''' <summary>
+    ''' Office 365 sites are those in SharePoint Online's own domain; they sign in through MSAL.
+    ''' </summary>
+    Public Function IsOffice365Site(ByVal strSiteURL As String) As Boolean
+        On Error Resume Next
+        Return LCase(New Uri(strSiteURL).Host).EndsWith(".sharepoint.com")
+    End Function
+
     Public Function GetAccessTokenFromSharePointServer(ByVal localUserEmail As String, SharePointSiteUrl As String) As ClientContext
 
         Dim strKey As String
