@@ -12,6 +12,12 @@ Public Class SharePointTests
     Implements IDisposable
 
     Private ReadOnly strHost As String = "http://portal-" & Guid.NewGuid().ToString("N") & ".example/"
+    Private ReadOnly strSite As String
+
+    Public Sub New()
+        TestEnvironment.Reset()
+        strSite = NewSite("sites/team")
+    End Sub
 
     Private Function NewSite(strPath As String) As String
         IO.Directory.CreateDirectory(IO.Path.Combine(Environment.GetEnvironmentVariable("SHAREPOINT_STANDIN_ROOT"), New Uri(strHost).Host, strPath))
@@ -35,7 +41,7 @@ Public Class SharePointTests
         Return objConnection.GetWebSite(If(dicSites, New Dictionary(Of String, cField)), If(dicLists, New Dictionary(Of String, cField)), True, "", intListType)
     End Function
 
-    Private Shared Function NewList(strSite As String, strTitle As String, Optional intTemplate As ListTemplateType = ListTemplateType.GenericList) As cSharePointConnection
+    Private Function NewList(strTitle As String, Optional intTemplate As ListTemplateType = ListTemplateType.GenericList) As cSharePointConnection
         Dim objSite As New cSharePointConnection(strSite)
         Dim strGUID As String = ""
         Assert.True(ReadSite(objSite))
@@ -51,9 +57,6 @@ Public Class SharePointTests
         Return objList.AddNewFields(colFields)
     End Function
 
-    ''' <summary>
-    ''' Field values from name, value pairs; attachments from file paths.
-    ''' </summary>
     Private Shared Function Values(ParamArray objPairs() As Object) As Dictionary(Of String, cNameValuePair)
         Dim dicValues As New Dictionary(Of String, cNameValuePair)
         For intPair As Integer = 0 To UBound(objPairs) Step 2
@@ -62,6 +65,9 @@ Public Class SharePointTests
         Return dicValues
     End Function
 
+    ''' <summary>
+    ''' Attachments as the helper offers them: files written beside the server's folder, keyed by name.
+    ''' </summary>
     Private Shared Function Files(ParamArray strNames() As String) As Dictionary(Of String, cNameValuePair)
         Dim dicFiles As New Dictionary(Of String, cNameValuePair)
         For Each strName As String In strNames
@@ -82,8 +88,6 @@ Public Class SharePointTests
 
     <Fact>
     Public Sub PublishesAnItemWithAnAttachmentAndListsTheSite()
-        TestEnvironment.Reset()
-        Dim strSite As String = NewSite("sites/team")
         NewSite("sites/team/projects")
         Using objDialogs As New Dialogs(AddressOf SignIn)
             Dim dicSites As New Dictionary(Of String, cField), dicLists As New Dictionary(Of String, cField)
@@ -91,7 +95,11 @@ Public Class SharePointTests
             Assert.Equal({strHost & "sites/team", strHost & "sites/team/projects"}, dicSites.Keys)
             Assert.Empty(dicLists)
 
-            Dim objList As cSharePointConnection = NewList(strSite, "Cases")
+            Dim strNewSite As String = ""
+            Assert.True(New cSharePointConnection(strSite).CreateNewSite("Archive", "", "archive", , , strNewSite))
+            Assert.Equal(strHost & "sites/team/archive", strNewSite)
+
+            Dim objList As cSharePointConnection = NewList("Cases")
             Assert.True(AddFields(objList, NewFieldSP("Sender", FieldType.Text, True), NewFieldSP("Received", FieldType.DateTime, True), NewFieldSP("Category", FieldType.Choice)))
             Dim blnProceed As Boolean
             Dim objFields As cSharePointFields = objList.GetListFields(blnProceed)
@@ -128,8 +136,6 @@ Public Class SharePointTests
 
     <Fact>
     Public Sub ReadsASiteOnlyWhenItExistsAndTheUserSignsIn()
-        TestEnvironment.Reset()
-        Dim strSite As String = NewSite("sites/team")
         Using objDialogs As New Dialogs()
             Assert.False(ReadSite(New cSharePointConnection(strSite)))
             Assert.Equal({"login"}, Kinds(objDialogs))
@@ -147,10 +153,8 @@ Public Class SharePointTests
 
     <Fact>
     Public Sub MissingListsAndItemsAreNotSignInFailures()
-        TestEnvironment.Reset()
-        Dim strSite As String = NewSite("sites/team")
         Using objDialogs As New Dialogs(AddressOf SignIn)
-            Dim objList As cSharePointConnection = NewList(strSite, "Cases")
+            Dim objList As cSharePointConnection = NewList("Cases")
             Dim blnProceed As Boolean
             Assert.Empty(New cSharePointConnection(strSite, "Nothing here").GetListFields(blnProceed).dicList)
             Assert.True(blnProceed)
@@ -167,12 +171,10 @@ Public Class SharePointTests
 
     <Fact>
     Public Sub ListsOnlyListsOfTheTypeAsked()
-        TestEnvironment.Reset()
-        Dim strSite As String = NewSite("sites/team")
         Using objDialogs As New Dialogs(AddressOf SignIn)
-            NewList(strSite, "Cases")
-            NewList(strSite, "Meetings", ListTemplateType.Events)
-            NewList(strSite, "Documents", CType(101, ListTemplateType))
+            NewList("Cases")
+            NewList("Meetings", ListTemplateType.Events)
+            NewList("Documents", CType(101, ListTemplateType))
             For Each objCase In {New With {.intType = 0, .strLists = "cases meetings"}, New With {.intType = 106, .strLists = "meetings"}, New With {.intType = 107, .strLists = "cases meetings"}}
                 Dim dicLists As New Dictionary(Of String, cField)
                 Assert.True(ReadSite(New cSharePointConnection(strSite), , dicLists, objCase.intType))
@@ -183,10 +185,8 @@ Public Class SharePointTests
 
     <Fact>
     Public Sub ChangesAChoiceFieldToMultipleChoice()
-        TestEnvironment.Reset()
-        Dim strSite As String = NewSite("sites/team")
         Using objDialogs As New Dialogs(AddressOf SignIn)
-            Dim objList As cSharePointConnection = NewList(strSite, "Cases")
+            Dim objList As cSharePointConnection = NewList("Cases")
             Assert.True(AddFields(objList, NewFieldSP("Category", FieldType.Choice)))
             Dim objUpdate As New SPFieldUpdate With {.InternalName = "Category", .DataType = FieldType.Choice, .blnMultiSelect = True, .ChoiceList = New List(Of String) From {"Red", "Green"}}
             Assert.True(objList.UpdateFieldSchemaOfListBatch(New Dictionary(Of String, SPFieldUpdate) From {{"Category", objUpdate}}))
@@ -197,10 +197,8 @@ Public Class SharePointTests
 
     <Fact>
     Public Sub DeletesOnlyTheAttachmentsNamed()
-        TestEnvironment.Reset()
-        Dim strSite As String = NewSite("sites/team")
         Using objDialogs As New Dialogs(AddressOf SignIn)
-            Dim objList As cSharePointConnection = NewList(strSite, "Cases")
+            Dim objList As cSharePointConnection = NewList("Cases")
             Dim blnProceed As Boolean
             Dim objItem As ListItem = objList.AddNewListItem(Values("Title", "with files"), blnProceed)
             objList.AddAttachmentThroughCSOM(objItem, "Cases", "/sites/team/Lists/Cases", 1, Files("a.txt", "b.txt"))

@@ -136,11 +136,9 @@ End Class
 
 Public Class FormsAuthenticationLoginInfo
     Public Property UserName As String
-    Public Property Password As String
 
     Public Sub New(userName As String, password As String)
         Me.UserName = userName
-        Me.Password = password
     End Sub
 End Class
 
@@ -324,7 +322,7 @@ Public Class Web
     Friend Function ListFolders() As String()
         Dim strLists As String = Path.Combine(Location(), "Lists")
         If Not Directory.Exists(strLists) Then Return {}
-        Return Directory.GetDirectories(strLists).Where(Function(d) IO.File.Exists(Path.Combine(d, "list.xml"))).ToArray()
+        Return Directory.GetDirectories(strLists).Where(Function(d) IO.File.Exists(Path.Combine(d, "list.xml"))).OrderBy(Function(d) d, StringComparer.OrdinalIgnoreCase).ToArray()
     End Function
 
     ''' <summary>
@@ -373,7 +371,7 @@ Public Class WebCollection
     End Function
 
     Friend Overrides Sub Refresh()
-        colItems = Directory.GetDirectories(objWeb.Location()).Where(Function(d) Path.GetFileName(d) <> "Lists").Select(Function(d) New Web(Ctx, objWeb.strUrl & "/" & Path.GetFileName(d))).ToList()
+        colItems = Directory.GetDirectories(objWeb.Location()).Where(Function(d) Path.GetFileName(d) <> "Lists").OrderBy(Function(d) d, StringComparer.OrdinalIgnoreCase).Select(Function(d) New Web(Ctx, objWeb.strUrl & "/" & Path.GetFileName(d))).ToList()
         colItems.ForEach(Sub(objSubWeb) objSubWeb.Refresh())
     End Sub
 End Class
