@@ -12,13 +12,24 @@ Public Module TestEnvironment
         IO.Directory.CreateDirectory(IO.Path.Combine(strRoot, "sharepoint"))
         Environment.SetEnvironmentVariable("OUTLOOK_STANDIN_STORE", IO.Path.Combine(strRoot, "store"))
         Environment.SetEnvironmentVariable("SHAREPOINT_STANDIN_ROOT", IO.Path.Combine(strRoot, "sharepoint"))
-        Try
-            Registry.CurrentUser.DeleteSubKeyTree("Software\PeldeNor")
-        Catch ex As ArgumentException
-            ' Nothing saved yet.
-        End Try
+        ' The values are removed and the keys kept: Mono's registry can't make a key again in the
+        ' same process once a tree holding a key named with "/" (a site address) was deleted.
+        Using key = Registry.CurrentUser.OpenSubKey("Software\PeldeNor", True)
+            If key IsNot Nothing Then ClearValues(key)
+        End Using
         Return strRoot
     End Function
+
+    Private Sub ClearValues(key As RegistryKey)
+        For Each strName In key.GetValueNames()
+            key.DeleteValue(strName)
+        Next
+        For Each strSubKey In key.GetSubKeyNames()
+            Using subKey = key.OpenSubKey(strSubKey, True)
+                ClearValues(subKey)
+            End Using
+        Next
+    End Sub
 
 End Module
 
