@@ -412,7 +412,7 @@ L0:
 320:                        End If
 330:                    End If
 340:                ElseIf strFieldDataType = "Note" Then
-350:                    strFieldChoiceSharePoint = Trim(fncNZ(Me.objListFields.GetSharePointFieldName(Trim(strListSP), Microsoft.SharePoint.Client.FieldType.Note), Microsoft.VisualBasic.VariantType.Char))
+350:                    strFieldChoiceSharePoint = Trim(fNZ(Me.objListFields.GetSharePointFieldName(Trim(strListSP), Microsoft.SharePoint.Client.FieldType.Note), Microsoft.VisualBasic.VariantType.Char))
 360:                    If strFieldChoiceSharePoint <> "" Then
 370:                        objupdateField = New SPFieldUpdate
 380:                        With objupdateField
@@ -436,7 +436,7 @@ L0:
 520:                        End If
 530:                    End If
 540:                ElseIf strFieldDataType = "User" Then
-550:                    strFieldChoiceSharePoint = Trim(fncNZ(Me.objListFields.GetSharePointFieldName(Trim(strListSP), Microsoft.SharePoint.Client.FieldType.User), Microsoft.VisualBasic.VariantType.Char))
+550:                    strFieldChoiceSharePoint = Trim(fNZ(Me.objListFields.GetSharePointFieldName(Trim(strListSP), Microsoft.SharePoint.Client.FieldType.User), Microsoft.VisualBasic.VariantType.Char))
 560:                    If strFieldChoiceSharePoint <> "" Then
 570:                        objupdateField = New SPFieldUpdate
 580:                        With objupdateField
@@ -1554,7 +1554,7 @@ L1:
 270:                objOutlookField = Me.objOutlookFields.dicList(strItem)
 280:                objMappedFields.dicList.Add(objOutlookField.FieldName, objOutlookField)
 
-290:                strSpFieldcreated = fncNZ(GetSharePointFieldName(strItem), Microsoft.VisualBasic.VariantType.Char)
+290:                strSpFieldcreated = fNZ(GetSharePointFieldName(strItem), Microsoft.VisualBasic.VariantType.Char)
 
 300:                If Trim(strSpFieldcreated) <> "" Then
 310:                    objSharePointList.dicList.Remove(strSpFieldcreated)

@@ -387,7 +387,7 @@ L0:
                         End If
                     End If
 340:            ElseIf strDataType = "Note" Then
-350:                strInternalFieldName = Trim(fncNZ(objListFields.GetSharePointFieldName(Trim(strSPValue), FieldType.Note), VariantType.Char))
+350:                strInternalFieldName = Trim(fNZ(objListFields.GetSharePointFieldName(Trim(strSPValue), FieldType.Note), VariantType.Char))
                     'it is note field
 360:                If strInternalFieldName <> "" Then
 370:                    Dim objFTU As New SPFieldUpdate
@@ -408,7 +408,7 @@ L0:
 510:                    If Not dicFieldsToUpdate.ContainsKey(strInternalFieldName) Then dicFieldsToUpdate.Add(strInternalFieldName, objFTU)
                     End If
 540:            ElseIf strDataType = "User" Then
-550:                strInternalFieldName = Trim(fncNZ(objListFields.GetSharePointFieldName(Trim(strSPValue), FieldType.User), VariantType.Char))
+550:                strInternalFieldName = Trim(fNZ(objListFields.GetSharePointFieldName(Trim(strSPValue), FieldType.User), VariantType.Char))
 560:                If strInternalFieldName <> "" Then
 570:                    Dim objFTU As New SPFieldUpdate
 580:                    With objFTU
@@ -538,7 +538,7 @@ L1:
 40:     Dim objSPConnection As cSharePointConnection = Nothing
 50:     objSPConnection = ConnectToSharePointListCommonCode(tCaseListSiteURL, tCaseListName, tCaseListGUID, False)
 60:     If objSPConnection IsNot Nothing Then
-70:         Dim objFTU As SPFieldUpdate = NewFieldSP(strFieldName, DataType, False, NoteType)
+70:         Dim objFTU As String = NewFieldSP(strFieldName, DataType, False, NoteType)
             'add field here
             colFields.Add(objFTU)
 80:         blnStatus = objSPConnection.AddNewFields(colFields)

@@ -67,7 +67,7 @@ Partial Public Class fMappings
                     objSelectedFields.dicList.Add(ObjDummy.FieldName, ObjDummy)
                     ' The list field already paired with this Outlook field is taken out of the
                     ' candidates; a blank result leaves the candidates unchanged.
-                    tSharePointFieldName = fncNZ(GetSharePointFieldName(OutlookFieldName), vbString)
+                    tSharePointFieldName = fNZ(GetSharePointFieldName(OutlookFieldName), vbString)
                     If Trim(tSharePointFieldName) <> "" Then
 
                         objSharePointFieldsTemp.dicList.Remove(tSharePointFieldName)

@@ -103,4 +103,30 @@ L0:
 
     End Function
 
+    ''' <summary>
+    ''' Key of a common list, "&lt;site&gt;/&lt;list&gt;", the form in which the processor names the list of
+    ''' a published folder's items. Callers compare keys case-insensitively.
+    ''' </summary>
+    Public Function GetKeyName(ByVal strSiteURL As String, ByVal strListName As String) As String
+        GetKeyName = GetKeyPart(strSiteURL) & "/" & GetKeyPart(strListName)
+    End Function
+
+    ''' <summary>
+    ''' Key of a list tied to one folder: the folder's EntryID before the common list's key.
+    ''' </summary>
+    Public Function GetKeyNameFolder(ByVal strFolderEntryID As String, ByVal strSiteURL As String, ByVal strListName As String) As String
+        GetKeyNameFolder = GetKeyPart(strFolderEntryID) & "/" & GetKeyName(strSiteURL, strListName)
+    End Function
+
+    ''' <summary>
+    ''' Keys travel in the processor's parameters, where "|" separates the fields, "*" stands for a
+    ''' space and line breaks separate entry IDs, so none of these may stay in a key.
+    ''' </summary>
+    Private Function GetKeyPart(ByVal strPart As String) As String
+        GetKeyPart = Trim(strPart)
+        For Each strChar As String In New String() {"|", "*", vbCr, vbLf}
+            GetKeyPart = Replace(GetKeyPart, strChar, "")
+        Next
+    End Function
+
 End Module

@@ -372,6 +372,37 @@ L0:
         '**************************************************
         Call subGlobalErrorHandler(Err, Erl, "SaveCredential", "")
     End Sub
+    ''' <summary>
+    ''' Turns a credential into the text stored for it: each UTF-8 byte is mixed with its position
+    ''' by fncMixBytes, then written as Base64. fncDecrypt is the exact inverse, and "" stays "".
+    ''' </summary>
+    Public Function fncEncrypt(ByVal strText As String) As String
+        On Error GoTo L0
+        '10
+        fncEncrypt = Convert.ToBase64String(fncMixBytes(System.Text.Encoding.UTF8.GetBytes(strText)))
+        '20
+        Exit Function
+L0:
+        Call subGlobalErrorHandler(Err, Erl, "fncEncrypt", "")
+    End Function
+    Public Function fncDecrypt(ByVal strText As String) As String
+        On Error GoTo L0
+        '10
+        fncDecrypt = System.Text.Encoding.UTF8.GetString(fncMixBytes(Convert.FromBase64String(strText)))
+        '20
+        Exit Function
+L0:
+        Call subGlobalErrorHandler(Err, Erl, "fncDecrypt", "")
+    End Function
+    ''' <summary>
+    ''' XOR with a value taken from each byte's position, so a second call gives the bytes back.
+    ''' </summary>
+    Private Function fncMixBytes(ByVal bytData() As Byte) As Byte()
+        For intIndex As Integer = 0 To bytData.Length - 1
+            bytData(intIndex) = bytData(intIndex) Xor CByte((intIndex * 73 + 41) Mod 256)
+        Next
+        Return bytData
+    End Function
     Private Function AddHTTPToSite(ByVal strRawURL As String) As String
         '10
         Dim strSiteUrL As String = strRawURL
@@ -1102,7 +1133,7 @@ L0:
         '20
         Dim strDate As String
         '30
-        strDate = Year(dtDate) & "-" & Month(dtDate) & "-" & Day(dtDate)
+        strDate = Year(dtDate) & "-" & Month(dtDate) & "-" & DateAndTime.Day(dtDate)
         '40
         ToTeamTimeSheetDateFormat = strDate
         '50

@@ -2,7 +2,6 @@ Imports System.IO
 Imports System.Net
 Imports Microsoft.SharePoint.Client.EventReceivers
 Imports Microsoft.VisualBasic.ApplicationServices
-Imports System.Windows.Forms.LinkLabel
 Imports System.Net.Mail
 Imports System.Globalization
 Imports System.Runtime.CompilerServices
@@ -681,7 +680,7 @@ ErrorHandler:
 20:
         Dim strDllFullPath As String = System.Reflection.Assembly.GetExecutingAssembly.CodeBase
 30:
-        strDllFullPath = Replace(strDllFullPath, "file:///", "")
+        strDllFullPath = Replace(strDllFullPath, If(Mid(strDllFullPath, 10, 1) = ":", "file:///", "file://"), "")
 40:
         strDllFullPath = Replace(strDllFullPath, "/", "\")
 50:

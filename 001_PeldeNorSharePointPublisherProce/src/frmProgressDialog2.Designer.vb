@@ -1,0 +1,63 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmProgressDialog2
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lblProgress = New System.Windows.Forms.Label()
+        Me.pb = New System.Windows.Forms.ProgressBar()
+        Me.SuspendLayout()
+        '
+        'lblProgress
+        '
+        Me.lblProgress.Location = New System.Drawing.Point(12, 9)
+        Me.lblProgress.Name = "lblProgress"
+        Me.lblProgress.Size = New System.Drawing.Size(360, 18)
+        Me.lblProgress.TabIndex = 1
+        '
+        'pb
+        '
+        Me.pb.Location = New System.Drawing.Point(12, 32)
+        Me.pb.Name = "pb"
+        Me.pb.Size = New System.Drawing.Size(360, 20)
+        Me.pb.TabIndex = 0
+        '
+        'frmProgressDialog2
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(384, 64)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.lblProgress)
+        Me.Controls.Add(Me.pb)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmProgressDialog2"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Please wait...."
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Friend WithEvents lblProgress As System.Windows.Forms.Label
+    Friend WithEvents pb As System.Windows.Forms.ProgressBar
+End Class

@@ -1,0 +1,143 @@
+Imports System.Reflection
+Imports PeldeNor.SharePointPublisherHelperP
+
+Public Class HelperTests
+
+    Private Const SITE As String = "http://sp.example/sites/team a"
+
+    ''' <summary>
+    ''' A folder list as the mapping dialog saves it, with field names holding the separators of
+    ''' the stored text.
+    ''' </summary>
+    Private Shared Function NewList(strEntryID As String, strListName As String) As cConfiguredList
+        Dim objList As New cConfiguredList With {.EntryID = strEntryID, .strFolderPath = "\\Mailbox\Inbox", .strMessageClass = "IPM.Note",
+            .strMailPostType = "0", .strFormType = "0", .ListSiteURL = SITE, .ListName = strListName, .ListGUID = "{42}", .Mappings = New cMappings}
+        For Each strField As String In {"Subject", "Re: a|b;c-d#SEP#e"}
+            objList.Mappings.dicList.Add(strField, New cMapping With {.OutlookField = strField, .SharePointField = "SP_" & strField})
+        Next
+        Return objList
+    End Function
+
+    <Fact>
+    Public Sub LanguageChosenInTheSettingsIsLoadedFromThePhraseTable()
+        TestEnvironment.Reset()
+        Dim arrTexts = GetType(mLanguages).GetFields().Where(Function(f) f.FieldType Is GetType(String) AndAlso Not f.IsLiteral).ToArray()
+        Dim dicEnglish = arrTexts.ToDictionary(Function(f) f.Name, Function(f) CStr(f.GetValue(Nothing)))
+        Try
+            ' Turkish is the table's last column; its empty cells fall back to English.
+            Dim objSettings As New cGlobalSettings With {.AppliedLanguage = "Turkish"}
+            objSettings.WriteSettings()
+            For Each objField In arrTexts
+                objField.SetValue(Nothing, "")
+            Next
+
+            InitializeLanguagePhrases()
+
+            Assert.Equal(16, intLangIndex)
+            Dim arrLoaded = arrTexts.Where(Function(f) CStr(f.GetValue(Nothing)) <> "").ToArray()
+            Assert.Equal(292, arrLoaded.Length)
+            For Each objField In arrLoaded
+                Assert.Equal(dicEnglish(objField.Name), objField.GetValue(Nothing))
+                Assert.Equal(dicEnglish(objField.Name), objPhrases(objField.Name).LangPhrase)
+            Next
+        Finally
+            For Each objField In arrTexts
+                objField.SetValue(Nothing, dicEnglish(objField.Name))
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAndListsSavedByOneProgramAreReadByTheOther()
+        TestEnvironment.Reset()
+        Dim objAddin As New cGlobalSettings
+        Dim intValue As Integer = 0
+        Dim arrSettings = GetType(cGlobalSettings).GetFields().Where(Function(f) f.FieldType Is GetType(Integer) OrElse f.FieldType Is GetType(String)).ToArray()
+        For Each objField In arrSettings
+            intValue -= 1
+            objField.SetValue(objAddin, If(objField.FieldType Is GetType(Integer), CObj(intValue), "v-" & objField.Name & ";x:y|z"))
+        Next
+        objAddin.objConfiguredListsMail.DicList.Add(GetKeyName(SITE, "Mails"), NewList("", "Mails"))
+        objAddin.objMonitoredFolderSettingsList.dicList.Add("\\Mailbox\Inbox", New cMonitoredFolderData With {
+            .Active = 1, .FolderPath = "\\Mailbox\Inbox", .SharePointList = CONST_COMMON_LIST & "Mails (" & SITE & ")"})
+        objAddin.WriteSettings()
+        objAddin.SaveConfiguredList("ConfiguredListsMail", objAddin.objConfiguredListsMail.ToStringValues)
+        objAddin.SaveConfiguredList("ConfiguredLists", "")
+
+        Dim objProcessor As New cGlobalSettings
+        objProcessor.ReadSettings(False)
+
+        For Each objField In arrSettings
+            Assert.Equal(objField.GetValue(objAddin), objField.GetValue(objProcessor))
+        Next
+        Assert.Equal("v-AppliedLanguage;x:y|z", ReadSettingFromRegistry("", "AppliedLanguage"))
+        Assert.Empty(objProcessor.objConfiguredLists.DicList)
+        Dim objList = objProcessor.GetCommonConfigureListFromKeyAndItemType(Microsoft.Office.Interop.Outlook.OlItemType.olPostItem, GetKeyName(SITE, "Mails"))
+        Assert.Equal("SP_Re: a|b;c-d#SEP#e", objList.Mappings.GetSharePointField("Re: a|b;c-d#SEP#e"))
+        Assert.Equal({"Subject", "Re: a|b;c-d#SEP#e"}, objList.Mappings.dicList.Keys)
+        Dim objFolderData = objProcessor.objMonitoredFolderSettingsList.dicList("\\Mailbox\Inbox")
+        Assert.Equal(1, objFolderData.Active)
+        Assert.Same(objList, objFolderData.objConfiguredList)
+    End Sub
+
+    <Fact>
+    Public Sub FolderListsAreFoundByKeyAndRemovedForBothPrograms()
+        TestEnvironment.Reset()
+        Dim objAddin As New cGlobalSettings
+        Dim strKey As String = GetKeyNameFolder("00AB", SITE, "Tasks")
+        objAddin.objConfiguredLists.DicList.Add(strKey, NewList("00AB", "Tasks"))
+        objAddin.SaveConfiguredList("ConfiguredLists", objAddin.objConfiguredLists.ToStringValues)
+
+        Dim objProcessor As New cGlobalSettings
+        objProcessor.ReadSettings(False)
+        Assert.Equal("Tasks", objProcessor.GetConfigureListFromKey(UCase(strKey)).ListName)
+        Assert.Null(objProcessor.GetConfigureListFromKey(GetKeyName(SITE, "Tasks")))
+        Assert.Null(objProcessor.GetCommonConfigureListFromKeyAndItemType(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem, strKey))
+
+        Assert.True(objProcessor.RemoveFolderConfiguredListFromSharePoint(strKey))
+        Assert.False(objProcessor.RemoveFolderConfiguredListFromSharePoint(strKey))
+        objAddin.ReadSettings(True)
+        Assert.Empty(objAddin.objConfiguredLists.DicList)
+    End Sub
+
+    <Fact>
+    Public Sub KeysReachTheProcessorUnchanged()
+        Dim strKey As String = GetKeyNameFolder("00AB" & vbCrLf, SITE & "|*", "Tasks * List")
+        Assert.Equal(strKey, GetKeyNameFolder("00AB" & vbCrLf, SITE & "|*", "Tasks * List"))
+        Assert.DoesNotContain("|", strKey)
+        Assert.DoesNotContain("*", strKey)
+        Assert.DoesNotContain(vbLf, strKey)
+        Assert.NotEqual(GetKeyName(SITE, "Tasks"), GetKeyNameFolder("", SITE, "Tasks"))
+        ' The add-in writes spaces as "*" between "|"-separated fields, and the processor undoes it.
+        Dim strParameters As String = Replace("3|user||path|store|entry||" & strKey & "|1|", " ", "*")
+        Assert.Equal(strKey, Split(Trim$(Replace(strParameters, "*", " ")), "|")(7))
+    End Sub
+
+    <Fact>
+    Public Sub CredentialsAreStoredEncryptedAndReadBack()
+        TestEnvironment.Reset()
+        UserName = "DOMAIN\user ü"
+        Password = "p|ss:w;rd"
+        Domain = ""
+        AuthenticationMode = SPAuthenticationMode.Forms
+        SaveCredential(SITE & "/Lists/Tasks")
+        Dim strStored As String = ReadSettingFromRegistry(EncodeFolderPath("http://sp.example/"), "PWord")
+        UserName = "" : Password = "" : Domain = "x" : AuthenticationMode = SPAuthenticationMode.DefaultCredentials
+
+        Try
+            ReadCredential("http://sp.example/other")
+
+            Assert.NotEqual("", strStored)
+            Assert.NotEqual("p|ss:w;rd", strStored)
+            Assert.Equal("DOMAIN\user ü", UserName)
+            Assert.Equal("p|ss:w;rd", Password)
+            Assert.Equal("", Domain)
+            Assert.Equal(SPAuthenticationMode.Forms, AuthenticationMode)
+        Finally
+            ' Cleared as the add-in clears cached credentials: Mono's registry would otherwise still
+            ' save this key, whose name holds "//", after the next Reset has deleted its folder.
+            DeleteKey(Microsoft.Win32.RegistryHive.CurrentUser, "Software\PeldeNor\DPOS\" & EncodeFolderPath("http://sp.example/"))
+        End Try
+    End Sub
+
+End Class
