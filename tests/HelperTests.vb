@@ -31,7 +31,10 @@ Public Class HelperTests
                 objField.SetValue(Nothing, "")
             Next
 
-            InitializeLanguagePhrases()
+            Using objDialogs As New Dialogs()
+                InitializeLanguagePhrases()
+                Assert.Empty(objDialogs.Seen)
+            End Using
 
             Assert.Equal(16, intLangIndex)
             Dim arrLoaded = arrTexts.Where(Function(f) CStr(f.GetValue(Nothing)) <> "").ToArray()
@@ -111,6 +114,11 @@ Public Class HelperTests
         ' The add-in writes spaces as "*" between "|"-separated fields, and the processor undoes it.
         Dim strParameters As String = Replace("3|user||path|store|entry||" & strKey & "|1|", " ", "*")
         Assert.Equal(strKey, Split(Trim$(Replace(strParameters, "*", " ")), "|")(7))
+    End Sub
+
+    <Fact>
+    Public Sub TheAddinFindsTheProcessorBesideTheHelper()
+        Assert.True(IO.File.Exists(GetAppFolderPath() & "SharePointPublisherProcessP.exe"))
     End Sub
 
     <Fact>
