@@ -132,20 +132,14 @@ Public Class HelperTests
         Dim strStored As String = ReadSettingFromRegistry(EncodeFolderPath("http://sp.example/"), "PWord")
         UserName = "" : Password = "" : Domain = "x" : AuthenticationMode = SPAuthenticationMode.DefaultCredentials
 
-        Try
-            ReadCredential("http://sp.example/other")
+        ReadCredential("http://sp.example/other")
 
-            Assert.NotEqual("", strStored)
-            Assert.NotEqual("p|ss:w;rd", strStored)
-            Assert.Equal("DOMAIN\user ü", UserName)
-            Assert.Equal("p|ss:w;rd", Password)
-            Assert.Equal("", Domain)
-            Assert.Equal(SPAuthenticationMode.Forms, AuthenticationMode)
-        Finally
-            ' Cleared as the add-in clears cached credentials: Mono's registry would otherwise still
-            ' save this key, whose name holds "//", after the next Reset has deleted its folder.
-            DeleteKey(Microsoft.Win32.RegistryHive.CurrentUser, "Software\PeldeNor\DPOS\" & EncodeFolderPath("http://sp.example/"))
-        End Try
+        Assert.NotEqual("", strStored)
+        Assert.NotEqual("p|ss:w;rd", strStored)
+        Assert.Equal("DOMAIN\user ü", UserName)
+        Assert.Equal("p|ss:w;rd", Password)
+        Assert.Equal("", Domain)
+        Assert.Equal(SPAuthenticationMode.Forms, AuthenticationMode)
     End Sub
 
 End Class
