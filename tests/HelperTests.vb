@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Windows.Forms
 Imports PeldeNor.SharePointPublisherHelperP
 
 Public Class HelperTests
@@ -104,6 +105,25 @@ Public Class HelperTests
     End Sub
 
     <Fact>
+    Public Sub ListsAreFoundForTheOutlookFolder()
+        TestEnvironment.Reset()
+        Dim ounMAPI = New Microsoft.Office.Interop.Outlook.Application().GetNamespace("MAPI")
+        Dim oufInbox = ounMAPI.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderInbox)
+        Dim objSettings As New cGlobalSettings
+        objSettings.objConfiguredLists.DicList.Add(GetKeyNameFolder(oufInbox.EntryID, SITE, "Tasks"), NewList(oufInbox.EntryID, "Tasks"))
+        objSettings.objConfiguredLists.DicList.Add(GetKeyNameFolder("00AB", SITE, "Tasks"), NewList("00AB", "Tasks"))
+        objSettings.objConfiguredListsMail.DicList.Add(GetKeyName(SITE, "Mails"), NewList("", "Mails"))
+
+        Assert.Equal({GetKeyNameFolder(oufInbox.EntryID, SITE, "Tasks")}, objSettings.GetConfiguredListsForFolder(oufInbox).DicList.Keys)
+        funcStartRedemption()
+        StartRdoSession()
+        Assert.Equal("Mails", objSettings.GetCommonConfigureListFromKey2_RDO(oufInbox.FolderPath, GetKeyName(SITE, "Mails")).ListName)
+        Dim strCalendar As String = ounMAPI.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderCalendar).FolderPath
+        Assert.Null(objSettings.GetCommonConfigureListFromKey2_RDO(strCalendar, GetKeyName(SITE, "Mails")))
+        subShutdownRdoSession()
+    End Sub
+
+    <Fact>
     Public Sub KeysReachTheProcessorUnchanged()
         Dim strKey As String = GetKeyNameFolder("00AB" & vbCrLf, SITE & "|*", "Tasks * List")
         Assert.Equal(strKey, GetKeyNameFolder("00AB" & vbCrLf, SITE & "|*", "Tasks * List"))
@@ -114,6 +134,48 @@ Public Class HelperTests
         ' The add-in writes spaces as "*" between "|"-separated fields, and the processor undoes it.
         Dim strParameters As String = Replace("3|user||path|store|entry||" & strKey & "|1|", " ", "*")
         Assert.Equal(strKey, Split(Trim$(Replace(strParameters, "*", " ")), "|")(7))
+    End Sub
+
+    <Fact>
+    Public Sub TheListPickerCreatesTheListWithTheTitleAndTypeChosen()
+        TestEnvironment.Reset()
+        Dim strHost As String = "portal-" & Guid.NewGuid().ToString("N") & ".example"
+        IO.Directory.CreateDirectory(IO.Path.Combine(Environment.GetEnvironmentVariable("SHAREPOINT_STANDIN_ROOT"), strHost, "sites", "team"))
+        Dim strSite As String = "http://" & strHost & "/sites/team"
+        Dim strOffered As String = ""
+
+        Using objDialogs As New Dialogs(
+            Function(frmDialog)
+                If frmDialog.Name = "login" Then
+                    CType(frmDialog.Controls("cboAuthenticationMode"), ComboBox).SelectedIndex = SPAuthenticationMode.DefaultCredentials
+                    Return DialogResult.OK
+                End If
+                Dim cmbTemplate = CType(frmDialog.Controls("cmbTemplate"), ComboBox)
+                strOffered = cmbTemplate.Text
+                frmDialog.Controls("tbTitle").Text = "Cases"
+                cmbTemplate.SelectedIndex = 5
+                CType(frmDialog.Controls("cmdCreate"), Button).PerformClick()
+                Return DialogResult.None
+            End Function)
+            ' The user opens the picker on the site, clicks the site and then New List.
+            Dim frmPicker As New fChooseSharePointList With {.SelectedSiteURL = strSite, .intListType = enCreateListType.Events}
+            frmPicker.Show()
+            Dim tvSites = CType(frmPicker.Controls.Find("tvSites", True)(0), TreeView)
+            GetType(fChooseSharePointList).GetMethod("NodeClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frmPicker, {tvSites.Nodes(0)})
+            CType(frmPicker.Controls.Find("cmdNewList", True)(0), Button).PerformClick()
+            Assert.Equal({"login", "frmNewList"}, objDialogs.Seen.Select(Function(s) s.Split(":"c)(0)))
+            frmPicker.Close()
+        End Using
+
+        Assert.Equal("Calendar", strOffered)
+        Dim objReader As New Microsoft.SharePoint.Client.ClientContext(strSite)
+        Dim objList = objReader.Web.Lists.GetByTitle("Cases")
+        objReader.Load(objList)
+        objReader.ExecuteQuery()
+        Assert.Equal(CInt(enCreateListType.Tasks), objList.BaseTemplate)
+        ' The sign-in's key is saved now, as in SharePointTests: Mono would save it only when the
+        ' run ends, after a later Reset.
+        Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\PeldeNor\DPOS\http://" & strHost & "/")?.Flush()
     End Sub
 
     <Fact>
