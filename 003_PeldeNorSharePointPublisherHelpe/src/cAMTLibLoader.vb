@@ -94,8 +94,10 @@ Partial Public NotInheritable Class cAMTLibLoader
 
     End Sub
 
-    Private Shared Function NewRedemptionObject(guid As Guid) As IUnknown
+    Private Shared Function NewRedemptionObject(guid As Guid) As Redemption.IUnknown
         Dim pUnk As Object = Nothing
+        ' Where the native library is absent, the class of the Redemption assembly that carries this CLSID is made.
+        If Not File.Exists(If(IntPtr.Size = 8, DllLocation64Bit, DllLocation32Bit)) Then Return TryCast(Activator.CreateInstance(GetType(Redemption.IUnknown).Assembly.GetTypes().First(Function(t) t.GUID = guid)), Redemption.IUnknown)
 
         _mutex.WaitOne()
         Try
@@ -139,7 +141,7 @@ Partial Public NotInheritable Class cAMTLibLoader
             _mutex.ReleaseMutex()
         End Try
 
-        Return TryCast(pUnk, IUnknown)
+        Return TryCast(pUnk, Redemption.IUnknown)
     End Function
     ''' <summary>
     ''' Each of these passes a fixed CLSID and returns a new instance; whichever is called first

@@ -67,20 +67,20 @@ Public Module mMAPINative64
             On Error Resume Next
 200:        With objEXAddress
 210:            .FullName = Trim(oRecipient.Name)
-220:            .Email = Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, mMAPINative.PR_SMTP_ADDRESS_A), VariantType.String))
-230:            .MobileTelephoneNumber = Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, PR_MOBILE_TELEPHONE_NUMBER_A), VariantType.String))
-240:            .Company = Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, PR_COMPANY_NAME_A), VariantType.String))
-250:            strTeam = Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, &H3A29001E), VariantType.String))
-260:            strTeam = strTeam & vbCrLf & Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, &H3A27001E), VariantType.String))
-270:            strTeam = strTeam & " " & Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, &H3A2A001E), VariantType.String))
-280:            strTeam = strTeam & vbCrLf & Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, &H3A28001E), VariantType.String))
-290:            strTeam = strTeam & " " & Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, &H3A26001E), VariantType.String))
+220:            .Email = Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, mMAPINative.PR_SMTP_ADDRESS_A), VariantType.String))
+230:            .MobileTelephoneNumber = Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, PR_MOBILE_TELEPHONE_NUMBER_A), VariantType.String))
+240:            .Company = Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, PR_COMPANY_NAME_A), VariantType.String))
+250:            strTeam = Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, &H3A29001E), VariantType.String))
+260:            strTeam = strTeam & vbCrLf & Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, &H3A27001E), VariantType.String))
+270:            strTeam = strTeam & " " & Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, &H3A2A001E), VariantType.String))
+280:            strTeam = strTeam & vbCrLf & Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, &H3A28001E), VariantType.String))
+290:            strTeam = strTeam & " " & Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, &H3A26001E), VariantType.String))
 300:            .BusinessAddress = strTeam
-310:            .HomeTelephoneNumber = Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, mMAPINative.PR_HOME_TELEPHONE_NUMBER_A), VariantType.String))
-320:            .CompanyMainTelephoneNumber = Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, mMAPINative.PR_OFFICE_TELEPHONE_NUMBER_A), VariantType.String))
-330:            .BusinessTelephoneNumber = Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, PR_BUSINESS_TELEPHONE_NUMBER_A), VariantType.String))
-340:            .Business2TelephoneNumber = Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, PR_BUSINESS2_TELEPHONE_NUMBER_A), VariantType.String))
-350:            .PrimaryTelephoneNumber = Trim(fncNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, PR_PRIMARY_TELEPHONE_NUMBER_A), VariantType.String))
+310:            .HomeTelephoneNumber = Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, mMAPINative.PR_HOME_TELEPHONE_NUMBER_A), VariantType.String))
+320:            .CompanyMainTelephoneNumber = Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, mMAPINative.PR_OFFICE_TELEPHONE_NUMBER_A), VariantType.String))
+330:            .BusinessTelephoneNumber = Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, PR_BUSINESS_TELEPHONE_NUMBER_A), VariantType.String))
+340:            .Business2TelephoneNumber = Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, PR_BUSINESS2_TELEPHONE_NUMBER_A), VariantType.String))
+350:            .PrimaryTelephoneNumber = Trim(fNZ(GetMAPIProperty64(oRecipient.AddressEntry.MAPIOBJECT, PR_PRIMARY_TELEPHONE_NUMBER_A), VariantType.String))
 360:        End With
             ' This keeps errors from the property reads from staying in Err after the block.
             Err.Clear()
@@ -124,7 +124,7 @@ L1:
 
             ' If the SMTP read fails, strSMTPAddress stays "", and that is what is returned.
             On Error Resume Next
-170:        strSMTPAddress = Trim(fncNZ(GetMAPIProperty64(objAddressEntry.MAPIOBJECT, mMAPINative.PR_SMTP_ADDRESS_A), VariantType.String))
+170:        strSMTPAddress = Trim(fNZ(GetMAPIProperty64(objAddressEntry.MAPIOBJECT, mMAPINative.PR_SMTP_ADDRESS_A), VariantType.String))
             Err.Clear()
 180:    End If
 

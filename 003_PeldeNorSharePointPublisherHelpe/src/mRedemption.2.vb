@@ -1,6 +1,5 @@
 Partial Public Module mRedemption
     '--------------------------- REDEMPTION VARIABLES ----------------------------------------------------
-    Public Const REDEMPTIONKEY As String = "YOUR_REDEMPTION_AUTH_KEY"
 
     ''' <summary>
     ''' Looks the item up by EntryID, adding the parent's StoreID when it can be read. Returns True
@@ -134,10 +133,10 @@ ErrorHandler:
 50:         Err.Clear()
 60:         On Error Resume Next
 70:         If objCurrentUser IsNot Nothing Then
-80:             OutlookCurrentUserName = fncNZ(objCurrentUser.Name, VariantType.Char)
-90:             OutlookCurrentUserEmail = fncNZ(objCurrentUser.SMTPAddress, VariantType.Char)
+80:             OutlookCurrentUserName = fNZ(objCurrentUser.Name, VariantType.Char)
+90:             OutlookCurrentUserEmail = fNZ(objCurrentUser.SMTPAddress, VariantType.Char)
 100:            If OutlookCurrentUserEmail = "" Then
-110:                OutlookCurrentUserEmail = fncNZ(objCurrentUser.Address, VariantType.Char)
+110:                OutlookCurrentUserEmail = fNZ(objCurrentUser.Address, VariantType.Char)
 120:            End If
 130:        End If
 140:        Err.Clear()
@@ -165,7 +164,7 @@ ErrorHandler:
 90:     End If
 100:    strMonth = CStr(Month(dtDate))
 110:    If Len(strMonth) = 1 Then strMonth = "0" & strMonth
-120:    strDay = CStr(Day(dtDate))
+120:    strDay = CStr(DateAndTime.Day(dtDate))
 130:    If Len(strDay) = 1 Then strDay = "0" & strDay
 140:    Return Year(dtDate) & "-" & strMonth & "-" & strDay & " " & strTime
 ErrorHandler:
@@ -190,7 +189,7 @@ ErrorHandler:
 110:    strTime = strHour & ":" & strMinute & ":00"
 120:    strMonth = CStr(Month(dtDate))
 130:    If Len(strMonth) = 1 Then strMonth = "0" & strMonth
-140:    strDay = CStr(Day(dtDate))
+140:    strDay = CStr(DateAndTime.Day(dtDate))
 150:    If Len(strDay) = 1 Then strDay = "0" & strDay
 160:    Return Year(dtDate) & "-" & strMonth & "-" & strDay & " " & strTime
 ErrorHandler:

@@ -1,8 +1,4 @@
-Imports PeldeNor.SharePointPublisherHelperP.PickManager
-Imports PeldeNor.SharePointPublisherHelperP.modBusinessObjects
-
 Partial Public Module mRedemption
-    Public Const REDEMPTIONKEY As String = "YOUR_REDEMPTION_KEY"
 
     ''' <summary>
     ''' Returns the sender's address, or an empty string if Redemption does not start or there is no

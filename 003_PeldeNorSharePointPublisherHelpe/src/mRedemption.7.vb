@@ -1,17 +1,12 @@
 Partial Public Module mRedemption
 
     ''' <summary>
-    ''' Assigned as AuthKey on each Redemption object created here before that object is used.
-    ''' </summary>
-    Public Const REDEMPTIONKEY = "<REDEMPTION_AUTH_KEY>"
-
-    ''' <summary>
     ''' Reads a user field through Redemption, or through the Outlook API when asked to, when
     ''' Redemption cannot start, or when the name lookup fails. Dates come back converted from GMT
     ''' to local time. A DBNull becomes "" for strings and 0 for other non-date types, and stays
     ''' DBNull for dates. On error the handler runs and no value is returned.
     ''' </summary>
-    Public Function GetFieldValueFromItem(ouiItem,
+    Public Function GetFieldValueFromItem(ouiItem As Object,
                                           strFieldName As String,
                                           Optional intDataType As VariantType = vbString,
                                           Optional blnOutlookAPI As Boolean = False)
@@ -83,9 +78,9 @@ errHandler:
     ''' and blnSave applies only to the Redemption path, because the Outlook path always passes
     ''' False. varValue is ByVal, so the conversion never alters the caller's variable.
     ''' </summary>
-    Public Sub SetFieldValueToItem(ByRef ouiItem,
+    Public Sub SetFieldValueToItem(ByRef ouiItem As Object,
                                     strFieldName As String,
-                                    varValue,
+                                    varValue As Object,
                                     Optional intDataType As VariantType = vbString,
                                     Optional blnOutlookAPI As Boolean = False,
                                     Optional blnSave As Boolean = False)
@@ -152,7 +147,7 @@ errHandler:
     ''' Recipients that yield "" are skipped, so two named recipients give "A;B" with no empty
     ''' entries. Errors after GetSafeObject are swallowed.
     ''' </summary>
-    Public Function GetSenderNameFromMailItem(ByVal ouiMail, Optional ByVal blnRecipient As Boolean = False) As String
+    Public Function GetSenderNameFromMailItem(ByVal ouiMail As Object, Optional ByVal blnRecipient As Boolean = False) As String
 
 10:     On Error GoTo errHandler
 

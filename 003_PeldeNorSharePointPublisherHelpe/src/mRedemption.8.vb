@@ -9,10 +9,6 @@ Partial Module mRedemption
         Email = 1
     End Enum
 
-    ''' <summary>
-    ''' Set as AuthKey on the RDO session created in GetAllMailboxesPaths.
-    ''' </summary>
-    Public Const REDEMPTIONKEY As String = "YOUR_REDEMPTION_AUTH_KEY"
     Public Function GetAllMailboxesPaths(ByVal blnSentFolder As Boolean) As String
         '
 10:     On Error GoTo Err_Description
