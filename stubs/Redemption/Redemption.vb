@@ -429,9 +429,9 @@ Public Class MAPIUtils
         Return CType(Obj, ItemObject).Data.NamedTag(ID)
     End Function
 
-    ''' <summary>The property by tag; for a property the item lacks, an empty value (Nothing).</summary>
+    ''' <summary>The property by tag; for a property the item lacks, an empty value (Null).</summary>
     Public Function HrGetOneProp(ByVal Obj As Object, ByVal PropTag As Integer) As Object
-        Return CType(Obj, ItemObject).Data.GetField(PropTag)
+        Return If(CType(Obj, ItemObject).Data.GetField(PropTag), DBNull.Value)
     End Function
 
     Public Sub HrSetOneProp(ByVal Obj As Object, ByVal PropTag As Integer, ByVal Value As Object, Optional ByVal bSave As Boolean = True)
