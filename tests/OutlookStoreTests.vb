@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Imports Microsoft.Office.Interop
 Imports PeldeNor.SharePointPublisherHelperP
 
@@ -15,79 +14,88 @@ Public Class OutlookStoreTests
         mVariables.blnAddinMode = blnAddin
         objRdoSession = Nothing
         objRedemption = Nothing
-        funcStartRedemption()
+        Assert.True(funcStartRedemption())
     End Sub
 
     <Theory>
     <InlineData(False)>
     <InlineData(True)>
     Public Sub ProcessorAndAddinReachTheSameItemsOfAStoreMadeByHand(blnAddin As Boolean)
-        Dim strFolder As String = IO.Path.Combine(TestEnvironment.Reset(), "store", "Inbox", "Projects")
-        IO.Directory.CreateDirectory(IO.Path.Combine(strFolder, "plan.files"))
-        IO.File.WriteAllText(IO.Path.Combine(strFolder, "plan.item"), "MessageClass: IPM.Note" & vbLf & "Subject: Plan" & vbLf & "SenderEmailAddress: ann@example.com" & vbLf &
-                             "To: Bob <bob@example.com>; carol@example.com" & vbLf & "User.SharePointList: Tasks" & vbLf & vbLf & "Line one" & vbLf & "Line two")
-        IO.File.WriteAllText(IO.Path.Combine(strFolder, "plan.files", "notes.txt"), "notes")
-        StartOutlook(blnAddin)
-        Dim oufFolder As Outlook.MAPIFolder = funcFolderFromPath("\\Mailbox\Inbox\Projects")
-        Dim ouiItem As Object = oufFolder.Items(1)
+        Using objDialogs As New Dialogs()
+            Dim strFolder As String = IO.Path.Combine(TestEnvironment.Reset(), "store", "Inbox", "Projects")
+            IO.Directory.CreateDirectory(IO.Path.Combine(strFolder, "plan.files"))
+            IO.File.WriteAllText(IO.Path.Combine(strFolder, "plan.item"), "MessageClass: IPM.Note" & vbLf & "Subject: Plan" & vbLf & "SenderEmailAddress: ann@example.com" & vbLf &
+                                 "To: Bob <bob@example.com>; carol@example.com" & vbLf & "User.SharePointList: Tasks" & vbLf & vbLf & "Line one" & vbLf & "Line two")
+            IO.File.WriteAllText(IO.Path.Combine(strFolder, "plan.files", "notes.txt"), "notes")
+            StartOutlook(blnAddin)
+            Dim oufFolder As Outlook.MAPIFolder = funcFolderFromPath("\\Mailbox\Inbox\Projects")
+            Dim ouiItem As Object = oufFolder.Items(1)
 
-        Assert.True(StartRdoSession())
-        Dim objFolder As Object = objRdoSession.GetFolderFromID(oufFolder.EntryID, oufFolder.StoreID)
-        Assert.Equal(objFolder.EntryID, funcFolderFromPathRDO(oufFolder.FolderPath).EntryID)
-        Assert.Equal(1, objFolder.Items.Count)
-        Dim objItem As Object = objRdoSession.GetMessageFromID(ouiItem.EntryID, oufFolder.StoreID)
-        Assert.Equal("Plan", objItem.Subject)
-        Assert.Equal("Line one" & vbCrLf & "Line two", objItem.Body)
-        Assert.Equal(ouiItem.Body, objItem.Body)
-        Assert.Equal("Tasks", GetFieldValueFromItemRDO(objItem, "SharePointList"))
+            Assert.True(StartRdoSession())
+            Dim objFolder As Object = objRdoSession.GetFolderFromID(oufFolder.EntryID, oufFolder.StoreID)
+            Assert.Equal(objFolder.EntryID, funcFolderFromPathRDO(oufFolder.FolderPath).EntryID)
+            Assert.Equal(1, objFolder.Items.Count)
+            Dim objItem As Object = objRdoSession.GetMessageFromID(ouiItem.EntryID, oufFolder.StoreID)
+            Assert.Equal("Plan", objItem.Subject)
+            Assert.Equal("Line one" & vbCrLf & "Line two", objItem.Body)
+            Assert.Equal(ouiItem.Body, objItem.Body)
+            Assert.Equal("Tasks", GetFieldValueFromItemRDO(objItem, "SharePointList"))
 
-        Dim strValue As Object = ""
-        Assert.True(GetSafeFieldValue(objItem, "Recipients", strValue))
-        Assert.Equal("bob@example.com;carol@example.com", strValue)
-        Assert.True(GetSafeFieldValue(objItem, "SenderEmailAddress", strValue))
-        Assert.Equal("ann@example.com", strValue)
+            Dim strValue As Object = ""
+            Assert.True(GetSafeFieldValue(objItem, "Recipients", strValue))
+            Assert.Equal("bob@example.com;carol@example.com", strValue)
+            Assert.True(GetSafeFieldValue(objItem, "SenderEmailAddress", strValue))
+            Assert.Equal("ann@example.com", strValue)
 
-        objTeamSettings = New cGlobalSettings With {.intRetainAttachmentsInSharePoint = -1}
-        Dim dicAttachments As New Dictionary(Of String, cNameValuePair)
-        CopyAttachmentsToTicket(objItem, dicAttachments, False)
-        Assert.Equal(5, dicAttachments("notes.txt").Size)
-        Assert.Equal("notes", IO.File.ReadAllText(dicAttachments("notes.txt").FieldValue))
+            objTeamSettings = New cGlobalSettings With {.intRetainAttachmentsInSharePoint = -1}
+            Dim dicAttachments As New Dictionary(Of String, cNameValuePair)
+            CopyAttachmentsToTicket(objItem, dicAttachments, False)
+            Assert.Equal(5, dicAttachments("notes.txt").Size)
+            Assert.Equal("notes", IO.File.ReadAllText(dicAttachments("notes.txt").FieldValue))
+            Assert.Empty(objDialogs.Seen)
+        End Using
     End Sub
 
     <Fact>
     Public Sub UserPropertyWrittenThroughOutlookIsReadThroughMAPIUtilsAndRDO()
-        TestEnvironment.Reset()
-        StartOutlook(True)
-        Dim ouiItem As Object = ounCurrNameSpace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox).Items.Add("IPM.Note")
-        Dim oupProperties As Outlook.UserProperties = ouiItem.UserProperties
-        subSetUserDefinedFieldValue(oupProperties, "SharePointItemID", "42")
-        subSetUserDefinedFieldValue(oupProperties, "SharePointPublished", #5/6/2024 7:08:09 AM#, VariantType.Date)
-        ouiItem.Save()
+        Using objDialogs As New Dialogs()
+            TestEnvironment.Reset()
+            StartOutlook(True)
+            Dim ouiItem As Object = ounCurrNameSpace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox).Items.Add("IPM.Note")
+            Dim oupProperties As Outlook.UserProperties = ouiItem.UserProperties
+            subSetUserDefinedFieldValue(oupProperties, "SharePointItemID", "42")
+            subSetUserDefinedFieldValue(oupProperties, "SharePointPublished", #5/6/2024 7:08:09 AM#, VariantType.Date)
+            ouiItem.Save()
 
-        Assert.Equal("42", GetFieldValueFromItem(ouiItem, "SharePointItemID"))
-        Assert.Equal(#5/6/2024 7:08:09 AM#, GetFieldValueFromItem(ouiItem, "SharePointPublished", vbDate))
-        Assert.Equal("", GetFieldValueFromItem(ouiItem, "SharePointSite"))
+            Assert.Equal("42", GetFieldValueFromItem(ouiItem, "SharePointItemID"))
+            Assert.Equal(#5/6/2024 7:08:09 AM#, GetFieldValueFromItem(ouiItem, "SharePointPublished", vbDate))
+            Assert.Equal("", GetFieldValueFromItem(ouiItem, "SharePointSite"))
 
-        StartOutlook(False)
-        Assert.True(StartRdoSession())
-        Dim objItem As Object = objRdoSession.GetMessageFromID(ouiItem.EntryID, ouiItem.Parent.StoreID)
-        Assert.Equal("42", GetFieldValueFromItemRDO(objItem, "SharePointItemID"))
-        Assert.Equal(#5/6/2024 7:08:09 AM#, GetFieldValueFromItemRDO(objItem, "SharePointPublished", VariantType.Date))
-        Assert.Equal(0, GetFieldValueFromItemRDO(objItem, "SharePointSite", VariantType.Integer))
+            StartOutlook(False)
+            Assert.True(StartRdoSession())
+            Dim objItem As Object = objRdoSession.GetMessageFromID(ouiItem.EntryID, ouiItem.Parent.StoreID)
+            Assert.Equal("42", GetFieldValueFromItemRDO(objItem, "SharePointItemID"))
+            Assert.Equal(#5/6/2024 7:08:09 AM#, GetFieldValueFromItemRDO(objItem, "SharePointPublished", VariantType.Date))
+            Assert.Equal(0, GetFieldValueFromItemRDO(objItem, "SharePointSite", VariantType.Integer))
+            Assert.Empty(objDialogs.Seen)
+        End Using
     End Sub
 
     <Fact>
     Public Sub SafeBodyOfAnOutlookItemIsItsHtmlElseItsText()
-        TestEnvironment.Reset()
-        StartOutlook(True)
-        Dim ouiItem As Object = oua.CreateItem(Outlook.OlItemType.olMailItem)
-        ouiItem.Body = "plain"
-        Assert.Equal("plain", GetSafeBodyFromOutlookItem(ouiItem))
-        ouiItem.HTMLBody = "<p>rich</p>"
-        Assert.Equal("<p>rich</p>", GetSafeBodyFromOutlookItem(ouiItem))
-        Assert.Equal("plain", GetSafeBodyFromOutlookItem(ouiItem, True))
-        ouiItem.MessageClass = "IPM.Sharing"
-        Assert.Equal("", GetSafeBodyFromOutlookItem(ouiItem))
+        Using objDialogs As New Dialogs()
+            TestEnvironment.Reset()
+            StartOutlook(True)
+            Dim ouiItem As Object = oua.CreateItem(Outlook.OlItemType.olMailItem)
+            ouiItem.Body = "plain"
+            Assert.Equal("plain", GetSafeBodyFromOutlookItem(ouiItem))
+            ouiItem.HTMLBody = "<p>rich</p>"
+            Assert.Equal("<p>rich</p>", GetSafeBodyFromOutlookItem(ouiItem))
+            Assert.Equal("plain", GetSafeBodyFromOutlookItem(ouiItem, True))
+            ouiItem.MessageClass = "IPM.Sharing"
+            Assert.Equal("", GetSafeBodyFromOutlookItem(ouiItem))
+            Assert.Empty(objDialogs.Seen)
+        End Using
     End Sub
 
     <Fact>
@@ -101,11 +109,11 @@ Public Class OutlookStoreTests
             .Save()
         End With
         Dim lstOffered As New List(Of String)
-        Dim fncFirst = Function(frm As Form)
-                           Dim lstChoices As ListBox = frm.Controls.OfType(Of ListBox)().Single()
+        Dim fncFirst = Function(frm As System.Windows.Forms.Form)
+                           Dim lstChoices = frm.Controls.OfType(Of System.Windows.Forms.ListBox)().Single()
                            lstOffered.AddRange(lstChoices.Items.Cast(Of String))
                            lstChoices.SelectedIndex = 0
-                           Return DialogResult.OK
+                           Return System.Windows.Forms.DialogResult.OK
                        End Function
 
         Using New Dialogs(fncFirst)
