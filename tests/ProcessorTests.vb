@@ -98,10 +98,6 @@ Public Class ProcessorTests
     ''' Starts the processor and returns the messages it sent.
     ''' </summary>
     Private Function RunProcessor(strFields As String) As List(Of String)
-        ' Mono writes registry keys to disk a few seconds after a change; the processor reads them now.
-        For Each strKeyName In {"", "\" & EncodeFolderPath(GetRootSiteURL(strSite))}
-            Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\PeldeNor\DPOS" & strKeyName)?.Flush()
-        Next
         Dim strProcessor As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SharePointPublisherProcessP.exe")
         Return Listen(
             Sub()

@@ -41,6 +41,7 @@ Public Module mRegistry
 270:        If IsDBNull(Value) Then Value = ""
 280:        TempKey.SetValue(ValueName, Value)              'Write the registry value
 290:        Err.Clear() 'If any error occurs, the operation was unsuccessful
+300:        TempKey.Close()
 310:    End If
 
 320:    Return True
@@ -78,6 +79,7 @@ ErrorHandler:
 200:    SubKey = ActualKey.OpenSubKey(Key)
 210:    If Not SubKey Is Nothing Then
 220:        RetVal = SubKey.GetValue(ValueName)               'Pick up the passed Value values
+225:        SubKey.Close()
 230:    End If
 
 240:    Return RetVal
