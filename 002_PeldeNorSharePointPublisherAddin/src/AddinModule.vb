@@ -490,6 +490,7 @@ Public Class AddinModule
 
 70:     Call InitializeLanguagePhrases()
 80:     SharePointPublisherHelperP.mVariables.intOutlookVersion = SharePointPublisherHelperP.mOutlookCode.OutlookVersion2(Me.OutlookApp)
+85:     If SharePointPublisherHelperP.mVariables.intOutlookVersion > 0 Then SharePointPublisherHelperP.mCommonCodes.WriteSettingToRegistry("", "intOutlookVersion", SharePointPublisherHelperP.mVariables.intOutlookVersion)
 
 90:     If SharePointPublisherHelperP.mVariables.intOutlookVersion < 14 Then
 100:       blnRibbonLoaded = True

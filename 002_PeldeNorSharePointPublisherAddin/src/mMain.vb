@@ -875,7 +875,7 @@ ErrorHandler:
     End Sub
 
 
-    Private Sub subEmptyPublishedTagsFromOutlookItem(ouiItem As Object)
+    Public Sub subEmptyPublishedTagsFromOutlookItem(ouiItem As Object)
         On Error GoTo ErrorHandler
         Dim strMessageClass As String
         Dim oupProps As Outlook.UserProperties = Nothing

@@ -158,9 +158,9 @@ Error_Handler:
 180:    If Not oitTest Is Nothing Then
             'Adds the SharePoint fields
 190:        On Error Resume Next
-200:        Call CType(oitTest.UserProperties.Add(PUBLISHED_ID, Outlook.OlUserPropertyType.olText, True), Outlook.UserProperty)
-210:        Call CType(oitTest.UserProperties.Add(PUBLISHED_LIST, Outlook.OlUserPropertyType.olText, True), Outlook.UserProperty)
-220:        Call CType(oitTest.UserProperties.Add(PUBLISHED_SITE, Outlook.OlUserPropertyType.olText, True), Outlook.UserProperty)
+200:        oitTest.UserProperties.Add(PUBLISHED_ID, Outlook.OlUserPropertyType.olText, True)
+210:        oitTest.UserProperties.Add(PUBLISHED_LIST, Outlook.OlUserPropertyType.olText, True)
+220:        oitTest.UserProperties.Add(PUBLISHED_SITE, Outlook.OlUserPropertyType.olText, True)
 230:        On Error Resume Next
 240:        oitTest.save()
 250:        oitTest.Delete()
