@@ -68,6 +68,10 @@ ErrorHandler:
         Return Right(Trim(strLicensedKey), 2) = "EL" Or IsExtendedTrial()
     End Function
 
+    ''' <summary>
+    ''' The temporary keys, which fLicense accepts without the server, end in "DX" and register the
+    ''' viewer only; its "Change license" calls such a key an Extended Trial.
+    ''' </summary>
     Public Function IsExtendedTrial() As Boolean
         Return Right(Trim(strLicensedKey), 2) = "DX"
     End Function
