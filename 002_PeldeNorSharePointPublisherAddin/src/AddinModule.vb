@@ -1589,7 +1589,7 @@ L0:     subGlobalErrorHandler(Err, Erl, "Toolbar.Explorer.ListAllSPSitesInDropDo
     End Sub
 
 
-    Private Sub cmdRegisterM_OnClick(ByVal sender As Object, ByVal control As AddinExpress.MSO.IRibbonControl, ByVal pressed As Boolean) Handles cmdRegisterM.OnClick
+    Private Sub cmdRegisterM_OnClick(ByVal sender As Object, ByVal control As AddinExpress.MSO.IRibbonControl, ByVal pressed As Boolean) Handles cmdRegisterM.OnClick, cmdRegisterI.OnClick
         Call subLicenseInformation()
     End Sub
 
