@@ -8,14 +8,20 @@ Public Class PipeServer
     Public Shared owner As Form
 
     ''' <summary>
-    ''' Runs on its own background thread until the owner form is gone. The next pipe instance
-    ''' listens before the answered one closes, so a client that calls meanwhile is not lost; a
-    ''' client that breaks off costs only its own message.
+    ''' Runs on its own background thread until the owner form is disposed, which ends the wait. The
+    ''' next pipe instance listens before the answered one closes, so a client that calls meanwhile
+    ''' is not lost; a client that breaks off costs only its own message.
     ''' </summary>
     Public Shared Sub createPipeServer()
+        Dim frmOwner As Form = owner
         Dim objPipe As IO.Pipes.NamedPipeServerStream = Nothing
+        Dim blnClosed As Boolean = False
         Dim strMessage As String
-        Do
+        AddHandler frmOwner.Disposed, Sub()
+                                            blnClosed = True
+                                            If objPipe IsNot Nothing Then objPipe.Dispose()
+                                        End Sub
+        Do Until blnClosed
             Try
                 If objPipe Is Nothing Then objPipe = NewPipe()
                 objPipe.WaitForConnection()
@@ -24,9 +30,9 @@ Public Class PipeServer
                     objPipe = NewPipe()
                     strMessage = New IO.StreamReader(objClient).ReadLine()
                 End Using
-                If strMessage <> "" Then owner.BeginInvoke(New Action(Of String)(AddressOf InterProcessMessages), strMessage)
+                If strMessage <> "" Then frmOwner.BeginInvoke(New Action(Of String)(AddressOf InterProcessMessages), strMessage)
             Catch ex As Exception
-                If owner Is Nothing OrElse owner.IsDisposed Then Exit Do
+                ' A client that broke off, or the wait ended with the owner.
             End Try
         Loop
     End Sub
