@@ -93,6 +93,12 @@ End Class
 
 Public Class TaskItem
     Inherits OutlookItem
+
+    Public Sub MarkComplete()
+        Data.SetValue("Complete", True)
+        Data.SetValue("PercentComplete", 100)
+        Data.SetValue("DateCompleted", Now)
+    End Sub
 End Class
 
 Public Class JournalItem
@@ -260,6 +266,10 @@ Public Class Attachments
         objData.AddAttachment(CStr(Source))
         Return NewAttachment(objData.AttachmentFiles().Last())
     End Function
+
+    Public Sub Remove(ByVal Index As Integer)
+        objData.RemoveAttachment(objData.AttachmentFiles()(Index - 1))
+    End Sub
 End Class
 
 Public Class Attachment

@@ -345,13 +345,23 @@ Namespace StandIn
         Public FilePath As String
         Private ReadOnly dicValues As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly lstNewAttachments As New List(Of String)
+        Private Shared ReadOnly dicLoaded As New Dictionary(Of String, StoreItem)
+        Private datRead As Date
 
         Public Sub New(ByVal objFolder As StoreFolder)
             Folder = objFolder
         End Sub
 
+        ''' <summary>
+        ''' Every object of one item shares its data, as in Outlook: an item is read once in a
+        ''' process, and again only when its file was changed since.
+        ''' </summary>
         Public Shared Function Load(ByVal objFolder As StoreFolder, ByVal strFile As String) As StoreItem
-            Dim objItem As New StoreItem(objFolder) With {.FilePath = strFile}
+            Dim objItem As StoreItem = Nothing
+            SyncLock dicLoaded
+                If dicLoaded.TryGetValue(strFile, objItem) AndAlso objItem.datRead = File.GetLastWriteTimeUtc(strFile) Then Return objItem
+            End SyncLock
+            objItem = New StoreItem(objFolder) With {.FilePath = strFile}
             If Not File.Exists(strFile) Then Return objItem
             Dim strLines() As String = File.ReadAllText(strFile).Replace(vbCrLf, vbLf).Split(CChar(vbLf))
             Dim i As Integer = 0
@@ -362,8 +372,16 @@ Namespace StandIn
             Loop
             If i < strLines.Length - 1 Then objItem.dicValues("Body") = String.Join(vbCrLf, strLines, i + 1, strLines.Length - i - 1)
             If objItem.Raw("MessageClass") = "" And Path.GetFileName(strFile) <> ".folder" Then objItem.Raw("MessageClass") = StoreFolder.MessageClassOf(objFolder.DefaultItemType)
+            objItem.Remember()
             Return objItem
         End Function
+
+        Private Sub Remember()
+            datRead = File.GetLastWriteTimeUtc(FilePath)
+            SyncLock dicLoaded
+                dicLoaded(FilePath) = Me
+            End SyncLock
+        End Sub
 
         ''' <summary>The stored text of a key, Nothing when absent; setting Nothing removes it.</summary>
         Public Property Raw(ByVal strKey As String) As String
@@ -460,6 +478,10 @@ Namespace StandIn
             Return lstFiles
         End Function
 
+        Public Sub RemoveAttachment(ByVal strFile As String)
+            If Not lstNewAttachments.Remove(strFile) Then File.Delete(strFile)
+        End Sub
+
         ''' <summary>Attaches a copy of the file; it is kept with the item when the item is saved.</summary>
         Public Sub AddAttachment(ByVal strFile As String)
             If Not File.Exists(strFile) Then Throw New FileNotFoundException("Cannot find this file.", strFile)
@@ -478,6 +500,7 @@ Namespace StandIn
                 If Not kvValue.Key.Equals("Body", StringComparison.OrdinalIgnoreCase) Then sbText.Append(kvValue.Key).Append(": ").Append(kvValue.Value.Replace("\", "\\").Replace(vbCrLf, "\n").Replace(vbLf, "\n").Replace(vbCr, "\n")).Append(vbLf)
             Next
             File.WriteAllText(If(strFile, FilePath), sbText.Append(vbLf).Append(Raw("Body")).ToString())
+            If strFile Is Nothing Then Remember()
         End Sub
 
         ''' <summary>Saves the item into its folder; a new item raises ItemAdd on that folder's Items.</summary>
@@ -513,6 +536,7 @@ Namespace StandIn
             If File.Exists(strNewPath) Then strNewPath = Path.Combine(objFolder.Dir, Guid.NewGuid().ToString("N") & ".item")
             File.Move(FilePath, strNewPath)
             FilePath = strNewPath
+            Remember()
             Folder = objFolder
             If Directory.Exists(strOldFiles) Then Directory.Move(strOldFiles, FilesDir)
             Items.RaiseItemAdd(Me)

@@ -452,6 +452,10 @@ Public Class MAPIUtils
         Return New RDORecipient(MailStore.Open(), Name)
     End Function
 
+    ''' <summary>Send and receive: sent mail is filed in Sent Items already, and there is no mail server to reach.</summary>
+    Public Sub DeliverNow()
+    End Sub
+
     Public Sub Cleanup()
     End Sub
 End Class
