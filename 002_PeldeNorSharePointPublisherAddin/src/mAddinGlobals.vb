@@ -58,7 +58,7 @@ ErrorHandler:
     ''' Opens the maker's home page in the web browser and returns its address.
     ''' </summary>
     Public Function ProductUrl() As String
-        ProductUrl = "https://www.peldenor.com"
+        ProductUrl = fncProductSite()
         Call ExecuteShell(ProductUrl)
     End Function
 

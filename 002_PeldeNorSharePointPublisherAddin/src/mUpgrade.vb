@@ -11,7 +11,7 @@ Public Module mUpgrade
 
     Private Const CONST_TITLE As String = "PeldeNor SharePoint Publisher (Personal) Addin"
 
-    Private Function fncProductSite() As String
+    Friend Function fncProductSite() As String
         Return fncClearEndSlash(ReadSettingFromRegistry("", "ProductSiteURL", "https://www.peldenor.com"))
     End Function
 
