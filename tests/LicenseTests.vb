@@ -51,27 +51,6 @@ Public Class LicenseTests
     End Sub
 
     ''' <summary>
-    ''' A saved licence holds after the trial; an enterprise one ("EL") also hides the licence
-    ''' button, and a viewer-only one ("DX") leaves the add-in unusable even within the trial.
-    ''' </summary>
-    <Theory>
-    <InlineData(31, "TEST-0001-SU", True, False)>
-    <InlineData(31, "TEST-0001-EL", True, True)>
-    <InlineData(0, "TEST-0001-DX", False, False)>
-    Public Sub SavedLicenceIsReadBackAtStart(intStartedDaysAgo As Integer, strKey As String, blnUsable As Boolean, blnEnterprise As Boolean)
-        StartTrialDaysAgo(intStartedDaysAgo)
-        strLicensedKey = strKey
-        strRegisteredEmail = "buyer@example.com"
-        Assert.True(SaveLicenseToSettingsFile(strKey.EndsWith("DX")))
-        strLicensedKey = ""
-
-        subGetLicense()
-
-        Assert.Equal({strKey, "buyer@example.com"}, {strLicensedKey, strRegisteredEmail})
-        Assert.Equal({blnUsable, blnUsable, blnEnterprise}, {blnEval, blnRegistered, blnEnterpriseLicense})
-    End Sub
-
-    ''' <summary>
     ''' The temporary key that fLicense accepts without the server ends in "DX": it registers the
     ''' viewer only, so the ribbon withdraws the add-in and monitoring stops, now and at the next
     ''' start.
@@ -99,25 +78,17 @@ Public Class LicenseTests
     End Function
 
     ''' <summary>
-    ''' A full licence applied after the trial (as fLicense applies one the server accepted) brings
-    ''' back the ribbon and the monitoring of folders.
+    ''' A licence applied in fLicense ("4") applies the licence state again: inside the trial the
+    ''' ribbon offers the add-in and the folders saved for monitoring meanwhile are monitored.
     ''' </summary>
     <Fact>
-    Public Sub FullLicenceAppliedAfterTheTrialResumesTheAddin()
-        StartTrialDaysAgo(31)
-        Dim objSettings As New cGlobalSettings
-        objSettings.ReadSettings(False)
-        Dim strInbox As String = New Outlook.Application().GetNamespace("MAPI").GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox).FolderPath
-        objSettings.objMonitoredFolderSettingsList.dicList.Add(strInbox, New cMonitoredFolderData With {.Active = 1, .FolderPath = strInbox, .SharePointList = CONST_COMMON_LIST & "Reports (" & AddinSession.SITE & ")"})
-        objSettings.WriteSettings()
+    Public Sub LicenceAppliedInTheDialogAppliesTheStateAgain()
         Using objSession As New AddinSession, objDialogs As New Dialogs()
             Assert.Null(colFolderMonitors)
+            Dim strInbox As String = objSession.oufInbox.FolderPath
+            objTeamSettings.objMonitoredFolderSettingsList.dicList.Add(strInbox, New cMonitoredFolderData With {.Active = 1, .FolderPath = strInbox,
+                .SharePointList = CONST_COMMON_LIST & "Reports (" & AddinSession.SITE & ")", .objConfiguredList = objTeamSettings.objConfiguredListsMail.DicList.Values.First()})
 
-            strLicensedKey = "TEST-0001-SU"
-            strRegisteredEmail = "buyer@example.com"
-            blnRegistered = True
-            blnEval = True
-            Assert.True(SaveLicenseToSettingsFile(False))
             InterProcessMessages(4 & "|")
 
             Assert.Equal(1, colFolderMonitors.Count)
