@@ -1035,7 +1035,7 @@ L0:
                         ' other internal property is flagged blnNormalField and not added here.
                         Dim blnNormalField As Boolean
                         Dim objItem As Object
-710:                    For i = 0 To objItemProperty.Count - 1
+710:                    For i = 1 To objItemProperty.Count
 720:                        blnNormalField = False
 
 730:                        objItem = objItemProperty.Item(i)
