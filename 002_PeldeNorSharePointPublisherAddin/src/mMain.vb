@@ -94,6 +94,7 @@ Public Module mMain
             If objTeamSettings.objMonitoredFolderSettingsList.dicList.Count > 0 Then
                 Call subMonitorFolders()
             End If
+            Call frmAuto.subPublishUnprocessedItemsAtStartup()
         End If
 
 
