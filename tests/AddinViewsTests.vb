@@ -63,6 +63,28 @@ Public Class AddinViewsTests
     End Sub
 
     ''' <summary>
+    ''' With "publish un-processed items at start-up" chosen, Outlook's start publishes each active
+    ''' monitored folder, skipping what was published before.
+    ''' </summary>
+    <Fact>
+    Public Sub StartUpPublishesTheMonitoredFoldersWhenChosen()
+        AddinSession.SaveMailList("Reports")
+        Dim objSettings As New cGlobalSettings
+        objSettings.ReadSettings(False)
+        objSettings.objMonitoredFolderSettingsList.dicList.Add("\\Mailbox\Inbox", New cMonitoredFolderData With {.Active = -1, .FolderPath = "\\Mailbox\Inbox", .SharePointList = CONST_COMMON_LIST & "Reports (" & AddinSession.SITE & ")"})
+        objSettings.WriteSettings()
+        WriteSettingToRegistry("", "intPublishUnprocessedItemsAtStartup", "-1")
+
+        Using objSession As New AddinSession, objDialogs As New Dialogs()
+            Dim strFields() As String = ReadSettingFromRegistry("", "ProcessParameters").Split("|"c)
+            Assert.Equal({"3", "\\Mailbox\Inbox", objSession.oufInbox.EntryID, "", GetKeyName(AddinSession.SITE, "Reports"), "1", "", "1"}, strFields.Take(1).Concat(strFields.Skip(3).Take(8)).Where(Function(s, i) i <> 2))
+            AddinSession.WaitFor(Function() Process.GetProcessesByName("SharePointPublisherProcessP").Length > 0)
+            objSession.objAddin.GetContainer().Components.OfType(Of ADXOutlookAppEvents)().First().RaiseQuit()
+            Assert.Empty(objDialogs.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Current View > Items grouped by SharePoint Site and List on the Inbox.
     ''' </summary>
     <Fact>
