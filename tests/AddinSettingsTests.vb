@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Imports AddinExpress.MSO
 Imports Microsoft.Office.Interop
 Imports PeldeNor.SharePointPublisherHelperP

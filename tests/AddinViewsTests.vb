@@ -1,5 +1,4 @@
 Imports System.Net
-Imports System.Windows.Forms
 Imports AddinExpress.MSO
 Imports PeldeNor.SharePointPublisherAddinP
 Imports PeldeNor.SharePointPublisherHelperP

@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Windows.Forms
 Imports Microsoft.Office.Interop
 Imports Microsoft.SharePoint.Client
 Imports PeldeNor.SharePointPublisherHelperP

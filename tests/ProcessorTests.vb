@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.IO.Pipes
-Imports System.Windows.Forms
 Imports Microsoft.Office.Interop
 Imports Microsoft.SharePoint.Client
 Imports PeldeNor.SharePointPublisherHelperP

@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Imports Microsoft.SharePoint.Client
 Imports PeldeNor.SharePointPublisherHelperP
 

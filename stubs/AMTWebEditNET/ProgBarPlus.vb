@@ -1,8 +1,6 @@
 ' Stands in for AMTWebEditNET's ProgBarPlus progress bar with its cBlendItems and cFocalPoints
 ' settings: a Windows Forms ProgressBar. It keeps the appearance settings the designers give it;
 ' a running Cylon bar is shown as a marquee, any other as a plain bar.
-Imports System.Drawing
-Imports System.Windows.Forms
 
 Public Class ProgBarPlus
     Inherits ProgressBar

@@ -1,5 +1,4 @@
 ' Stands in for FarPoint Spread's combo box cell type (FarPoint.Win.Spread.CellType.ComboBoxCellType).
-Imports System.Windows.Forms
 
 Namespace CellType
 

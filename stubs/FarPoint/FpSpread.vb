@@ -1,7 +1,6 @@
 ' Stands in for FarPoint Spread for Windows Forms (FarPoint.Win.Spread): the spreadsheet control that
 ' the mapping forms hold, showing its active sheet in a Windows Forms DataGridView.
 Imports System.ComponentModel
-Imports System.Windows.Forms
 
 Public Enum ScrollBarPolicy
     AsNeeded

@@ -1,7 +1,6 @@
 ' Stands in for FarPoint Spread's sheet (FarPoint.Win.Spread.SheetView) with its cells, columns and
 ' column header: the sheet's rows and columns are those of a Windows Forms DataGridView.
 Imports System.ComponentModel
-Imports System.Windows.Forms
 Imports FarPoint.Win.Spread.CellType
 
 ''' <summary>
