@@ -141,9 +141,11 @@ Public Class AddinMessagesTests
         AddinSession.SaveMailList("Reports")
     End Sub
 
-    <Fact>
-    Public Sub PublishedItemIsTaggedAndOffersItsUpdate()
-        Call New cGlobalSettings With {.intAllowUpdateToExistingSharePointItem = 1}.WriteSettings()
+    <Theory>
+    <InlineData(1)>
+    <InlineData(0)>
+    Public Sub PublishedItemIsTaggedAndOffersItsUpdate(intAllowUpdate As Integer)
+        Call New cGlobalSettings With {.intAllowUpdateToExistingSharePointItem = intAllowUpdate}.WriteSettings()
         Using objSession As New AddinSession, objDialogs As New Dialogs()
             Dim ouiMail As Object = objSession.NewMail("Quarterly report")
 
@@ -152,7 +154,7 @@ Public Class AddinMessagesTests
             Dim ouiTagged As Object = objSession.Reread(ouiMail)
             Assert.Equal({"7", "Reports", AddinSession.SITE}, {"SharePointItemID", "SharePointList", "SharePointSite"}.Select(Function(s) CStr(ouiTagged.UserProperties.Find(s).Value)))
             Assert.Equal("New Item #7 published in SharePoint List", objSession.PopupText())
-            Assert.Contains("Update #7", objSession.Ribbon(ouiMail))
+            Assert.Equal(intAllowUpdate <> 0, objSession.Ribbon(ouiMail).Contains("Update #7"))
             Assert.Empty(objDialogs.Seen)
         End Using
     End Sub

@@ -733,7 +733,7 @@ L0:     subGlobalErrorHandler(Err, Erl, "Addin.ShowMultipleItemsMode", "")
 
     ''' <summary>
     ''' Sets the explorer group for one item. First, all explorer menus and per-item buttons are set
-    ''' to blnEval. An item counts as published only when its trimmed "SharePointItemID" field is
+    ''' to blnEval, except Update and Withdraw, which only the settings show. An item counts as published only when its trimmed "SharePointItemID" field is
     ''' not empty. Otherwise the four per-item buttons are hidden. For a published item, captions
     ''' end in " #" plus the id, so an id of "42" gives LANG_UPDATE &amp; " #42". Tooltips replace
     ''' [ID], [X] and [Y] with the id, the list name and the site name. Each visibility is read into
@@ -766,8 +766,8 @@ L0:     subGlobalErrorHandler(Err, Erl, "Addin.ShowMultipleItemsMode", "")
 210:    strTicketID = Trim(mRedemption.GetFieldValueFromItem(ouiItem, "SharePointItemID", Microsoft.VisualBasic.VariantType.String, False))
 220:    dnAdminSettingsM.Visible = blnEval
 230:    sepMail1.Visible = blnEval
-240:    cmdUpdateM.Visible = blnEval
-250:    cmdDeleteM.Visible = blnEval
+240:    cmdUpdateM.Visible = False
+250:    cmdDeleteM.Visible = False
 260:    cmdUntagM.Visible = blnEval
 270:    cmdOpenInSharePointM.Visible = blnEval
 280:    dnPublishToM.Visible = blnEval
