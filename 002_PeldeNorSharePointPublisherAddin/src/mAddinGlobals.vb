@@ -5,6 +5,11 @@ Imports PeldeNor.SharePointPublisherHelperP
 ''' </summary>
 Public Module mAddinGlobals
 
+    ''' <summary>
+    ''' Title of the add-in's notices and messages.
+    ''' </summary>
+    Friend Const ADDIN_TITLE As String = "PeldeNor SharePoint Publisher (Personal) Addin"
+
     Public objAddinInstance As AddinModule
     ''' <summary>
     ''' cMonitorFolder objects keyed by folder path; Nothing while no folder is monitored.

@@ -8,8 +8,6 @@ Imports PeldeNor.SharePointPublisherHelperP
 ''' </summary>
 Public Module mInterProcessMessages
 
-    Private Const ADDIN_TITLE As String = "PeldeNor SharePoint Publisher (Personal) Addin"
-
     ''' <summary>
     ''' The code before the first "|" says what happened: an item published or updated, items
     ''' removed from SharePoint, a folder batch finished, the settings changed (0) or a licence

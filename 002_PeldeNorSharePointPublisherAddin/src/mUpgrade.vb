@@ -9,8 +9,6 @@ Imports PeldeNor.SharePointPublisherHelperP.mHTTPRequest
 ''' </summary>
 Public Module mUpgrade
 
-    Private Const CONST_TITLE As String = "PeldeNor SharePoint Publisher (Personal) Addin"
-
     Friend Function fncProductSite() As String
         Return fncClearEndSlash(ReadSettingFromRegistry("", "ProductSiteURL", "https://www.peldenor.com"))
     End Function
@@ -32,13 +30,13 @@ Public Module mUpgrade
 60:     On Error GoTo L0
 
 70:     If verLatest Is Nothing Then
-80:         If blnSilent = False Then MsgBox("Unable to check for updates. Please check your internet connection!", MsgBoxStyle.Exclamation, CONST_TITLE)
+80:         If blnSilent = False Then MsgBox("Unable to check for updates. Please check your internet connection!", MsgBoxStyle.Exclamation, ADDIN_TITLE)
 90:     ElseIf verLatest > New Version(fncAppVersion()) Then
-100:        If MsgBox("A new version " & verLatest.ToString & " is available (this is version " & fncAppVersion() & ")." & vbNewLine & vbNewLine & "Do you want to download it now?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, CONST_TITLE) = MsgBoxResult.Yes And UBound(strLines) > 0 Then
+100:        If MsgBox("A new version " & verLatest.ToString & " is available (this is version " & fncAppVersion() & ")." & vbNewLine & vbNewLine & "Do you want to download it now?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, ADDIN_TITLE) = MsgBoxResult.Yes And UBound(strLines) > 0 Then
 110:            Call ExecuteShell(Trim(strLines(1)))
 120:        End If
 130:    ElseIf blnSilent = False Then
-140:        MsgBox("You have the latest version (" & fncAppVersion() & ").", MsgBoxStyle.Information, CONST_TITLE)
+140:        MsgBox("You have the latest version (" & fncAppVersion() & ").", MsgBoxStyle.Information, ADDIN_TITLE)
 150:    End If
 
 160:    Exit Sub
