@@ -115,7 +115,7 @@ Public Class AddinHostTests
     <Theory>
     <InlineData("select Plain|menu ""Publish To""|click ""Common List - Mails ({site})""", "0|{path}|{store}|{inbox}|{Plain}|{key}|1|||0|")>
     <InlineData("open Plain|menu ""Publish To...""|click ""Mails ({site})""", "0|{path}|{store}|{inbox}|{Plain}|{folderkey}|0|||0|")>
-    <InlineData("menu ""Publish Folder To""|click ""Mails ({site})""", "3|{path}|{store}|{inbox}||{folderkey}|0||0|0|")>
+    <InlineData("select Plain|menu ""Publish To""|menu ""Publish Folder To""|click ""Mails ({site})""", "3|{path}|{store}|{inbox}||{folderkey}|0||0|0|")>
     <InlineData("select Published|click ""Update #42""", "1|{path}|{store}|{inbox}|{Published}|{key}|1|")>
     <InlineData("select Published|click ""Withdraw #42""|answer Yes", "2|{path}|{store}|{inbox}|{Published}|{key}|1|42|")>
     <InlineData("menu ""Personal Settings""|click ""Configure SharePoint Lists for this folder""", "MappingMode|{path}|{store}|{inbox}|")>

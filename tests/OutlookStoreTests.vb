@@ -88,7 +88,6 @@ Public Class OutlookStoreTests
             StartOutlook(True)
             Dim ouiItem As Object = oua.CreateItem(Outlook.OlItemType.olMailItem)
             ouiItem.Body = "plain"
-            Assert.Equal("plain", GetSafeBodyFromOutlookItem(ouiItem))
             ouiItem.HTMLBody = "<p>rich</p>"
             Assert.Equal("<p>rich</p>", GetSafeBodyFromOutlookItem(ouiItem))
             Assert.Equal("plain", GetSafeBodyFromOutlookItem(ouiItem, True))

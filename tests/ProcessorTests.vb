@@ -162,6 +162,26 @@ Public Class ProcessorTests
     End Sub
 
     <Fact>
+    Public Sub PublishesAPlainTextMailsBodyAsHTMLWithoutAnErrorReport()
+        Dim objContext As New ClientContext(strSite)
+        objContext.Web.Lists.GetByTitle("Cases").Fields.AddFieldAsXml("<Field Type=""Note"" Name=""HTMLBody"" DisplayName=""HTMLBody"" RichText=""TRUE""/>", False, AddFieldOptions.AddFieldInternalNameHint)
+        objContext.ExecuteQuery()
+        Dim ouiMail = NewMail("Plain text")
+        ouiMail.Body = "first line" & vbCrLf & "a < b"
+        ouiMail.Save()
+        StartAsMain()
+        objSelectedConfigureList.Mappings.dicList.Add("HTMLBody", New cMapping With {.OutlookField = "HTMLBody", .SharePointField = "HTMLBody"})
+        Using objDialogs As New Dialogs()
+
+        Listen(Sub() Processor.ToSharePoint(objRdoSession.GetMessageFromID(ouiMail.EntryID, oufInbox.StoreID), , , , oufInbox.StoreID, ouiMail.EntryID))
+
+        Assert.Empty(objDialogs.Seen)
+        Assert.Matches("<body>first line<br>\s*a &lt; b</body>", CStr(ReadItem(1)("HTMLBody")))
+        End Using
+        subShutdownRdoSession()
+    End Sub
+
+    <Fact>
     Public Sub DeletesTheItemFromSharePoint()
         Dim ouiMail = NewMail("To withdraw")
         Assert.Single(RunProcessor(Fields(enActionMode.SF_TO_SHAREPOINT, ouiMail.EntryID)))

@@ -383,11 +383,17 @@ Namespace StandIn
             End SyncLock
         End Sub
 
-        ''' <summary>The stored text of a key, Nothing when absent; setting Nothing removes it.</summary>
+        ''' <summary>
+        ''' The stored text of a key, Nothing when absent; setting Nothing removes it. As in Outlook,
+        ''' an item with a body and no HTMLBody of its own gives its body as HTML for HTMLBody.
+        ''' </summary>
         Public Property Raw(ByVal strKey As String) As String
             Get
                 Dim strValue As String = Nothing
                 dicValues.TryGetValue(strKey, strValue)
+                If strValue Is Nothing AndAlso strKey.Equals("HTMLBody", StringComparison.OrdinalIgnoreCase) AndAlso Raw("Body") <> "" Then
+                    strValue = "<html><body>" & Net.WebUtility.HtmlEncode(Raw("Body").Replace(vbCrLf, vbLf)).Replace(vbLf, "<br>" & vbCrLf) & "</body></html>"
+                End If
                 Return strValue
             End Get
             Set(ByVal value As String)

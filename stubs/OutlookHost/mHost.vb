@@ -16,6 +16,8 @@ Module mHost
     Private blnStarted As Boolean
     Private blnRunning As Boolean
     Private intDialogs As Integer
+    ' The menu that the last "menu" command opened, until a click closes it.
+    Private objOpenMenu As ADXRibbonMenu
 
     Sub Main()
         ouaHost = New Outlook.Application
@@ -85,16 +87,23 @@ Module mHost
                     objItem.Subject = strArgs(3)
                     For Each strField As String In strArgs.Skip(4)
                         Dim intAt As Integer = strField.IndexOf("="c)
-                        objItem.UserProperties.Add(strField.Substring(0, intAt), Outlook.OlUserPropertyType.olText).Value = strField.Substring(intAt + 1)
+                        If strField.StartsWith("Body=") Then
+                            objItem.Body = strField.Substring(intAt + 1)
+                        Else
+                            objItem.UserProperties.Add(strField.Substring(0, intAt), Outlook.OlUserPropertyType.olText).Value = strField.Substring(intAt + 1)
+                        End If
                     Next
                     objItem.Save()
                     Console.WriteLine("delivered " & strArgs(3) & " to " & objFolder.FolderPath)
                 Case "menu"
-                    Dim objMenu As ADXRibbonMenu = FindControl(strArgs(1))
-                    objMenu.RaiseOnCreate()
-                    Show(objMenu.Controls, 1)
+                    objOpenMenu = FindControl(strArgs(1))
+                    objOpenMenu.RaiseOnCreate()
+                    Show(objOpenMenu.Controls, 1)
                 Case "click"
-                    Dim objButton As ADXRibbonButton = FindControl(strArgs(1))
+                    Dim objButton As ADXRibbonButton = Nothing
+                    If objOpenMenu IsNot Nothing Then objButton = FindControl(strArgs(1), objOpenMenu.Controls)
+                    If objButton Is Nothing Then objButton = FindControl(strArgs(1))
+                    objOpenMenu = Nothing
                     objButton.RaiseOnClick()
                     Console.WriteLine("clicked " & objButton.Caption)
                 Case "ribbon"
