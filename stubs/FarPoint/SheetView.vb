@@ -275,11 +275,21 @@ End Class
 ''' <summary>
 ''' A text cell, or with a combo cell type a drop-down list whose choices are the items of the cell
 ''' type's ListControl when the user opens it (so a list filled after the cell type was given counts).
+''' It draws its own text, as Spread shows it at any row height: Mono's grid draws none in a row
+''' lower than the font's line with its margins.
 ''' </summary>
 Friend Class SpreadCell
     Inherits DataGridViewTextBoxCell
 
     Friend CellType As ComboBoxCellType
+
+    Protected Overrides Sub Paint(graphics As Graphics, clipBounds As Rectangle, cellBounds As Rectangle, rowIndex As Integer, cellState As DataGridViewElementStates, value As Object, formattedValue As Object, errorText As String, cellStyle As DataGridViewCellStyle, advancedBorderStyle As DataGridViewAdvancedBorderStyle, paintParts As DataGridViewPaintParts)
+        MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, paintParts And Not DataGridViewPaintParts.ContentForeground)
+        If (paintParts And DataGridViewPaintParts.ContentForeground) = 0 OrElse IsInEditMode Then Exit Sub
+        Dim flgAlignment As TextFormatFlags = If(cellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter, TextFormatFlags.HorizontalCenter, If(cellStyle.Alignment = DataGridViewContentAlignment.MiddleRight, TextFormatFlags.Right, TextFormatFlags.Left))
+        TextRenderer.DrawText(graphics, Convert.ToString(formattedValue), cellStyle.Font, cellBounds, If((cellState And DataGridViewElementStates.Selected) <> 0, cellStyle.SelectionForeColor, cellStyle.ForeColor),
+                              flgAlignment Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis)
+    End Sub
 
     Public Overrides ReadOnly Property EditType As Type
         Get
