@@ -177,6 +177,13 @@ Public Class ProcessorTests
 
         Assert.Empty(objDialogs.Seen)
         Assert.Matches("<body>first line<br>\s*a &lt; b</body>", CStr(ReadItem(1)("HTMLBody")))
+
+        ' A mail with no body at all has a blank HTMLBody, and no pair for the column.
+        Dim ouiEmpty = NewMail("No body")
+        Listen(Sub() Processor.ToSharePoint(objRdoSession.GetMessageFromID(ouiEmpty.EntryID, oufInbox.StoreID), , , , oufInbox.StoreID, ouiEmpty.EntryID))
+
+        Assert.Empty(objDialogs.Seen)
+        Assert.Equal("No body", ReadItem(2)("Title"))
         End Using
         subShutdownRdoSession()
     End Sub

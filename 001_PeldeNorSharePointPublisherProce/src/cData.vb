@@ -35,12 +35,12 @@ Public Class cData
         If objSelectedConfigureList.Mappings.dicList.ContainsKey("Body") = True Then
             ' True is passed for the plain Body and False for HTMLBody.
             strBody = GetSafeBodyFromOutlookItem(ouiItem, True)
-            dicList.Add("Body", strBody)
+            dicList("Body") = strBody
         End If
 
         If objSelectedConfigureList.Mappings.dicList.ContainsKey("HTMLBody") = True Then
             strBody = GetSafeBodyFromOutlookItem(ouiItem, False)
-            dicList.Add("HTMLBody", strBody)
+            dicList("HTMLBody") = strBody
         End If
         ' The sender address is read through GetSafeObject rather than the Outlook object model.
         If objSelectedConfigureList.Mappings.dicList.ContainsKey("SenderEmailAddress") = True Then
@@ -170,7 +170,7 @@ caseGetRecipientsEmails_Error:
                     If Not GetSafeFieldValue(ouiItem, cm.OutlookField, ovMapped, intCaseID) Then
                         ovMapped = GetOutlookValueFromObjectModel(ouiItem, cm.OutlookField)
 
-                        If IsDBNull(ovMapped) Or Trim(ovMapped) = "" Then
+                        If IsDBNull(ovMapped) OrElse Trim(ovMapped) = "" Then
                             ovMapped = GetFieldValueFromItemRDO(ouiItem, cm.OutlookField, vbString, False)
                         End If
                     End If
@@ -773,9 +773,9 @@ cAddFieldValuePair_Error:
         If objSelectedConfigureList.Mappings.dicList.ContainsKey("HTMLBody") = True Then
             cm = objSelectedConfigureList.Mappings.dicList.Item("HTMLBody")
             AddFieldValuePair(cm.SharePointField, GetOutlookFieldValue(cm.OutlookField), cm.OutlookField)
-            ' Assumes AddFieldValuePair has just stored a pair under this column. A blank HTMLBody
+            ' AddFieldValuePair may have just stored a pair under this column. A blank HTMLBody
             ' value adds none.
-            BodyNamePairValue = dicFieldsToUpdate.Item(cm.SharePointField)
+            If dicFieldsToUpdate.ContainsKey(cm.SharePointField) Then BodyNamePairValue = dicFieldsToUpdate.Item(cm.SharePointField)
         End If
 
         Exit Sub
@@ -917,7 +917,7 @@ cItemToSharePoint_Error:
 
                         If IsValidDate(dteTemp) Then
 
-                            varValue = GetSharePointDateFormatFromString(CStr(varValue))
+                            varValue = GetSharePointDateFormatFromString(CStr(dteTemp))
 
                         Else
                             varValue = ""
