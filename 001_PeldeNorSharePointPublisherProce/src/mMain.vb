@@ -159,6 +159,7 @@ Public Module mMain
 					If objFolder Is Nothing Then
 						Exit Do
 					Else
+						On Error GoTo L4
 						objConfiguredList = New cConfiguredList
 						objSelectedConfigureList = New cConfiguredList
 						fCommonList = New fChooseCommonLists
@@ -224,6 +225,7 @@ Public Module mMain
 				On Error Resume Next
 				' Common lists are looked up by item type first, then by folder path. Any
 				' error leaves Nothing here.
+				objSelectedConfigureList = Nothing
 				objSelectedConfigureList = objTeamSettings.GetCommonConfigureListFromKeyAndItemType(intOutlookItemType, SelectedKey)
 				If objSelectedConfigureList Is Nothing Then
 					objSelectedConfigureList = objTeamSettings.GetCommonConfigureListFromKey2_RDO(strRootFolderPath, SelectedKey)
