@@ -1392,7 +1392,7 @@ L0:     subGlobalErrorHandler(Err, Erl, "Toolbar.Explorer.ListAllViewsInDropDown
 50:     objApp = oua.ActiveExplorer
 60:     Dim oufCurrentSelectFolder As Outlook.MAPIFolder = objApp.CurrentFolder()
 70:     If oufCurrentSelectFolder IsNot Nothing Then
-80:         dnViews = dnPublishToM
+80:         dnViews = dnViewsM
 90:         If dnViews IsNot Nothing Then
 100:            If objRBtnItem IsNot Nothing Then
 110:                Dim vn As String = objRBtnItem.Caption
