@@ -30,6 +30,7 @@ Public Class frmProcessAllItems
 90:             For Each objFolderData In objNewFoldersList.dicList.Values
 100:                If objFolderData.SharePointList <> "" Then
 110:                    On Error Resume Next
+                        myFolder = Nothing
 120:                    myFolder = mOutlookCode.funcFolderFromPath(objFolderData.FolderPath, False)
 130:                    Err.Clear()
 140:                    On Error GoTo ERROR_Renamed
