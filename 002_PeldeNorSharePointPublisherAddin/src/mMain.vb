@@ -495,6 +495,7 @@ ErrorHandler:
 
         Dim fform As New frmAuto
         fform.ShowDialog()
+        fform.Dispose()
         fform = Nothing
 
         Exit Sub
@@ -746,6 +747,7 @@ ErrorHandler:
                     For Each objActiveItem In objSelectedItems
                         strID = CStr(GetFieldValueFromItem(objActiveItem, "SharePointItemID", VariantType.String, False))
                         If strID <> "" Then
+                            blnCommonListMode = False
                             strConfigureListKey = GetSavedConfiguredKeyFromPublishedItem(objActiveItem, blnCommonListMode)
                             Call DeleteItemFromSharePoint(oufFolder, strID, objActiveItem.EntryID, strConfigureListKey, blnCommonListMode)
                         End If
@@ -1316,6 +1318,7 @@ ErrorHandler:
         Dim frm As New fLicense
         frm.ShowDialog()
         frm.Close()
+        frm.Dispose()
 
         Exit Sub
 ErrorHandler:
@@ -1329,6 +1332,7 @@ ErrorHandler:
     Public Sub showAboutDialog()
         Dim fAbout As New frmAbout
         fAbout.ShowDialog()
+        fAbout.Dispose()
     End Sub
 
     Public Sub subKillAllTITProcesses()
