@@ -96,8 +96,9 @@ ERROR_HANDLER:
 
     End Function
     ''' <summary>
-    ''' Does nothing and returns True if a context exists and the authentication mode is unchanged.
-    ''' Otherwise it builds a new ClientContext for SiteURL, or for Url when SiteURL is empty.
+    ''' Does nothing and returns True if a context exists, blnReadCredential is set and the
+    ''' authentication mode is unchanged. Otherwise it builds a new ClientContext for SiteURL, or for
+    ''' Url when SiteURL is empty; a retry passes False to use the credentials just entered.
     ''' </summary>
     Private Function AuthenticateCredential(Optional ByVal SiteURL As String = "", Optional ByVal blnReadCredential As Boolean = True, Optional ByRef errObject As ErrObject = Nothing _
     , Optional ByRef strLineNumber As Integer = 0) As Boolean
@@ -106,7 +107,7 @@ ERROR_HANDLER:
 30:     Dim Rtrn As Boolean = True
 40:     blnTriedAccessToken = False
 
-50:     If context Is Nothing Or AuthenticationMode <> PreviousAuthenticationMode Then
+50:     If context Is Nothing Or Not blnReadCredential Or AuthenticationMode <> PreviousAuthenticationMode Then
 60:         ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12 Or SecurityProtocolType.Tls11 Or SecurityProtocolType.Tls
 70:         If SiteURL = "" Then
 80:             strSPSiteURL = Url
@@ -629,7 +630,7 @@ ERROR_HANDLER:
 560:                                Dim strNoteField As String = ""
 570:                                If objSPFieldUpdate.FullHTML Then
 580:                                    strNoteField = "<Field Name=*" & objSPFieldUpdate.InternalName & "* " _
-                                        & "DisplayName=*" & objSPFieldUpdate.DisplayName & "* " _
+                                        & "DisplayName=*" & Replace(System.Security.SecurityElement.Escape(objSPFieldUpdate.DisplayName), "*", "&#42;") & "* " _
                                         & "Type=*Note* RichText=*TRUE* RichTextMode=*FullHtml* RowOrdinal=*0* AppendOnly=*False* RestrictedMode=*TRUE* IsolateStyles=*TRUE* NumLines=*10* Required=*FALSE* />"
 590:                                Else
 600:                                    Dim strRichText As String = ""
@@ -639,7 +640,7 @@ ERROR_HANDLER:
 640:                                        strRichText = "RichText=*FALSE* "
 650:                                    End If
 660:                                    strNoteField = "<Field Name=*" & objSPFieldUpdate.InternalName & "* " _
-                                        & "DisplayName=*" & objSPFieldUpdate.DisplayName & "* " _
+                                        & "DisplayName=*" & Replace(System.Security.SecurityElement.Escape(objSPFieldUpdate.DisplayName), "*", "&#42;") & "* " _
                                         & "Type=*Note* " & strRichText & " RowOrdinal=*0* AppendOnly=*False* NumLines=*10* Required=*FALSE* />"
 670:                                End If
 680:                                Field.SchemaXml = Replace(strNoteField, "*", Chr(34))
@@ -665,6 +666,10 @@ ERROR_HANDLER:
 860:            End If
 
 870:            context.ExecuteQuery()
+                If Err.Number <> 0 Then
+                    blnReturn = False
+                    Err.Clear()
+                End If
 880:            Exit Do
 890:        ElseIf Trim(UserName) = "" Then
                 Dim strErrDesc As String
@@ -935,6 +940,7 @@ ERROR_HANDLER:
 20:     Dim NewItem As ListItem = Nothing
 30:     Dim lItemCreateInfo As New ListItemCreationInformation
 40:     NewItem = list.AddItem(lItemCreateInfo)
+        On Error Resume Next
 
 50:     For Each vFields In dicFields.Values
 70:         NewItem(vFields.FieldName) = vFields.FieldValue
@@ -945,6 +951,7 @@ ERROR_HANDLER:
 120:        End If
 130:        Err.Clear()
 140:    Next
+        On Error GoTo ERROR_HANDLER
 150:    NewItem.Update()
 
 160:    context.Load(NewItem, Function(lt) lt.Id)
@@ -1285,6 +1292,7 @@ ERROR_HANDLER:
                     End If
                 Else
 570:                SaveCurrentUserInfoToRegistry(web.CurrentUser)
+                    blnReturn = True
                     Exit Do
                 End If
             Else
@@ -1466,7 +1474,7 @@ ERROR_HANDLER:
 10:     On Error GoTo ERROR_HANDLER
 20:     Dim attInfo As Client.AttachmentCreationInformation
 
-30:     Using fileStream As New FileStream(filepath, FileMode.Open)
+30:     Using fileStream As New FileStream(filepath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
 40:         attInfo = New Client.AttachmentCreationInformation
 
 50:         attInfo.FileName = System.IO.Path.GetFileName(filepath)
@@ -1701,7 +1709,7 @@ ERROR_HANDLER:
 290:            If sharePointVersion > 14 Then
 300:                newUrl = NewSite.Url
 310:            Else
-320:                newUrl = context.Site.Url & NewSite.ServerRelativeUrl
+320:                newUrl = New Uri(context.Site.Url).GetLeftPart(UriPartial.Authority) & NewSite.ServerRelativeUrl
 330:            End If
 340:        Else
 350:            ErrorMessasge = "The site '" & SiteName & "' might have already existed!" & vbNewLine & _
