@@ -94,6 +94,7 @@ eh:
         Dim strKey As String
 
         ' Read data string
+        If StringToParse = "" Then Exit Sub
         data = Split(StringToParse, "#SEP#")
 
         ' For each list entry
