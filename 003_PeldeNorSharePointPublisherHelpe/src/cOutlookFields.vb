@@ -90,7 +90,7 @@ ErrorHandler:
 170:        End With
             ' Names already present are kept and later duplicates are dropped, so parsing into a
             ' list filled by a Get...Fields call never replaces those entries.
-            If Not dicList.ContainsKey(objItem.FieldName) Then
+            If objItem.FieldName <> "" AndAlso Not dicList.ContainsKey(objItem.FieldName) Then
 180:            dicList.Add(objItem.FieldName, objItem)
 190:        End If
 200:    Next
@@ -103,9 +103,9 @@ ErrorHandler:
     End Sub
 
     ''' <summary>
-    ''' Writes name;type;user-defined for each field, joined by ":", for example
-    ''' "Subject;1;0:Custom;1;-1". CInt(True) is -1, and FromString reads that back as True. The
-    ''' SharePoint column is not written, so FromString finds no fourth part. An empty list gives
+    ''' Writes name;type;user-defined;SharePoint column for each field, joined by ":", for example
+    ''' "Subject;1;0;Title:Custom;1;-1;". CInt(True) is -1, and FromString reads that back as True.
+    ''' FromString reads the SharePoint column back from the fourth part. An empty list gives
     ''' "".
     ''' </summary>
     Public Function ToStringValues() As String
@@ -123,6 +123,7 @@ ErrorHandler:
 100:                    strTempString = .FieldName & ";"
 110:                    strTempString = strTempString & .FieldType & ";"
 120:                    strTempString = strTempString & CInt(.UserDefined)
+                        strTempString = strTempString & ";" & .SharePointField
 130:                End With
 
 
