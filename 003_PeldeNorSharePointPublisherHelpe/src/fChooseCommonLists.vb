@@ -67,7 +67,7 @@ L0:
     End Sub
 
     Private Sub optNew_CheckedChanged(sender As Object, e As EventArgs) Handles optNew.CheckedChanged
-        lvLists.Enabled = False
+        lvLists.Enabled = Not optNew.Checked
         lblWarning.Visible = False
     End Sub
 
