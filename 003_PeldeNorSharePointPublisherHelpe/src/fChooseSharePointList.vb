@@ -88,6 +88,8 @@ L0:
 
         lblWarning.Visible = False
         tvSites.Nodes.Clear()
+        ChosenSiteParentURL = ""
+        objChosenTreeNode = Nothing
 
         If Trim(txtSiteURL.Text) = "" Then GoTo L0
 		showProgressDialog()
@@ -259,6 +261,7 @@ L0:         'Disposing objects
 L1:
         EndProgressDialog()
         tmrRetrieve.Enabled = False
+        blnAlreadyLoaded = False
         subGlobalErrorHandler(Err, Erl, "fMain.RetreiveSharePointList", "")
 
     End Sub
@@ -449,7 +452,7 @@ L1:
         If blnSave Then   'P.345
             saveURLsToRegistry = True
             Dim intCount As Integer
-            intCount = UBound(arrURL)
+            intCount = 0
             strURLs = "" 'P.352
 
             For Each URL In arrURL
@@ -460,6 +463,7 @@ L1:
                         Else
                             strURLs = strURLs & vbNewLine & LCase(CStr(URL))
                         End If
+                        intCount = intCount + 1
                     End If
                 End If
             Next
@@ -574,6 +578,7 @@ L0:
         Dim objSubNode As TreeNode = Nothing
         Dim pos As Integer = 0
 		Dim blnShowLevels As Boolean = False, strSiteURL As String = objSiteNode.Tag
+		Dim blnWasLoading As Boolean = blnAlreadyLoaded
 
 		lblWarning.Visible = False
 		objSharePointTest = New cSharePointConnection(strSiteURL)
@@ -669,7 +674,7 @@ L0:
 
         'Disposing objects
 		objSharePointTest = Nothing
-        blnAlreadyLoaded = False
+        blnAlreadyLoaded = blnWasLoading
 
         If objTopLevelSiteInfo IsNot Nothing Then
             objTopLevelSiteInfo.Clear()
@@ -786,6 +791,7 @@ L0:
         TopMost = False
         On Error Resume Next
         frmList.Close()
+        frmList.Dispose()
         frmList = Nothing
         Err.Clear()
         Exit Sub 'P.497
@@ -933,6 +939,7 @@ L0:
         TopMost = False
         On Error Resume Next
         frmSite.Close()
+        frmSite.Dispose()
         frmSite = Nothing
         Err.Clear()
         Exit Sub
