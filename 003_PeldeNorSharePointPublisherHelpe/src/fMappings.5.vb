@@ -29,12 +29,12 @@ cboClass_Click_Error:
     End Sub
 
     ''' <summary>
-    ''' IPM.Note is shown only when the combo has no items; otherwise IPM.Post is shown. LoadDefault
+    ''' IPM.Note is shown only when the first (mail) entry is selected; otherwise IPM.Post is shown. LoadDefault
     ''' runs only when blnJustLoaded is False.
     ''' </summary>
     Private Sub cboPostMail_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboPostMail.SelectedIndexChanged
 10:     On Error GoTo cboPostMail_Click_Error
-20:     If cboPostMail.Items.Count = 0 Then
+20:     If cboPostMail.SelectedIndex = 0 Then
 30:         lblDefaultClass.Text = "IPM.Note"
 40:     Else
 50:         lblDefaultClass.Text = "IPM.Post"
