@@ -48,7 +48,9 @@ Partial Public Class fMappings
         TargetOutlookFieldName = ""
         ' From here the candidate columns are the list's fields minus those already used by a grid
         ' row (removed below), so auto-matching cannot pair one column with two Outlook fields.
-        objSharePointFieldsTemp = objListFields
+        For Each tFieldKey As String In objListFields.dicList.Keys
+            objSharePointFieldsTemp.dicList.Add(tFieldKey, objListFields.dicList.Item(tFieldKey))
+        Next
 
         Dim tSharePointFieldName = ""
 
