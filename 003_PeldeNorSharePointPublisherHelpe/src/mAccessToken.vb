@@ -19,6 +19,10 @@ Module mAccessToken
     ' Store the access token for the duration of our run.
     Dim _accessToken As String
 
+    ' Client kept for the run so its in-memory token cache holds the signed-in account.
+    Dim _app As IPublicClientApplication
+    Dim _appTenantId As String
+
     Public blnTriedAccessToken As Boolean = False
 
     ''' <summary>
@@ -96,7 +100,11 @@ Module mAccessToken
 
                          If blnError = True Then
                              'Either work with Azure AD App or Departmental App Registration.
-                             strKey = Await GetAccessTokenAsync(True)
+                             Try
+                                 strKey = Await GetAccessTokenAsync(True)
+                             Catch ex As Exception
+                                 Return
+                             End Try
                          End If
 
                          Try
@@ -123,7 +131,11 @@ Module mAccessToken
     Public Async Function GetAccessTokenAsync(Optional blnInteractive As Boolean = False) As Task(Of String)
         ' FirstOrDefault gives Nothing when the cache has no account; the silent call then throws,
         ' which sends the caller to interactive sign-in.
-        Dim app As IPublicClientApplication = PublicClientApplicationBuilder.Create(ClientId).WithAuthority(AzureCloudInstance.AzurePublic, TenantId, True).WithDefaultRedirectUri().Build()
+        If _app Is Nothing OrElse _appTenantId <> TenantId Then
+            _app = PublicClientApplicationBuilder.Create(ClientId).WithAuthority(AzureCloudInstance.AzurePublic, TenantId, True).WithDefaultRedirectUri().Build()
+            _appTenantId = TenantId
+        End If
+        Dim app As IPublicClientApplication = _app
         Dim accounts As IEnumerable(Of IAccount) = Await app.GetAccountsAsync()
         Dim result As AuthenticationResult
 
