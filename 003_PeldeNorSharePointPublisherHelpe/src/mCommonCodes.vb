@@ -1033,8 +1033,8 @@ L1:
         '40
         If objTeamSettings.intHideProgressBar = 0 Then
             '50
-            If fProgressDialog Is Nothing Then
-                fProgressDialog = New frmProgressDialog
+            If Not fProgressDialog Is Nothing Then
+                EndProgressDialog()
             End If
             fProgressDialog = New frmProgressDialog
             '60
@@ -1189,6 +1189,7 @@ L0:
         Dim subKey As String = "Software\PeldeNor\DPOS"
 
         My.Computer.Registry.CurrentUser.DeleteSubKeyTree(subKey)
+        DeleteRootKey = True
         '40
         Exit Function
 L0:
