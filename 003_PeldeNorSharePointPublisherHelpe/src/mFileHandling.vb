@@ -632,6 +632,7 @@ ErrorHandler:
         ' Starts the process and returns True without waiting for it to finish. An error leaves
         ' the result False.
         napp.Start()
+        napp.Dispose()
 
 240:
         strResult = True
@@ -730,7 +731,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         ' Create an instance of Random
 20:
-        Dim rng As New Random()
+        Static rng As New Random()
 
         ' Define the possible characters that can appear in the random string
 30:
