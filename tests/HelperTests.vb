@@ -38,7 +38,7 @@ Public Class HelperTests
 
             Assert.Equal(16, intLangIndex)
             Dim arrLoaded = arrTexts.Where(Function(f) CStr(f.GetValue(Nothing)) <> "").ToArray()
-            Assert.Equal(292, arrLoaded.Length)
+            Assert.Equal(293, arrLoaded.Length)
             For Each objField In arrLoaded
                 Assert.Equal(dicEnglish(objField.Name), objField.GetValue(Nothing))
                 Assert.Equal(dicEnglish(objField.Name), objPhrases(objField.Name).LangPhrase)

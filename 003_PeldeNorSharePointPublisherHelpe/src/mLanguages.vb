@@ -1346,6 +1346,8 @@ Public Sub LoadLanguages(Optional ByVal LangIndex As Integer = 1)
 
 2770:   LANG_AUTO_CHECK_NEW_VERSION_FROM_WWW = objPhrases("LANG_AUTO_CHECK_NEW_VERSION_FROM_WWW").LangPhrase
 
+2775:   LANG_KNOW_MORE_ADFS = objPhrases("LANG_KNOW_MORE_ADFS").LangPhrase
+
 ' Both the normal path and the handler leave through this label. Code placed between the last
 ' assignment and here runs only when every lookup succeeded.
 L0:
