@@ -224,7 +224,7 @@ GlobalErrorHandler:
         '---------------------------------------------------------------------------------------
         '
         Dim objThisField As Outlook.UserProperty = Nothing
-        Dim objUserProperties As Outlook.ItemProperties = Nothing
+        Dim objUserProperties As Outlook.UserProperties = Nothing
 
         On Error GoTo GlobalErrorHandler
 
@@ -637,6 +637,8 @@ LongErrorHandler:
 
         varFolders = Split(strFolders, ";")
         oufFolderTemp = oufFolder
+
+        If TypeOf oufFolder.Parent Is Outlook.NameSpace Then Return "\\" & strFolderList
 
         Do While Not blnSubFolder
             oufFolderTemp = oufFolderTemp.Parent
