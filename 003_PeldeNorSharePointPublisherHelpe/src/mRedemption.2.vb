@@ -71,6 +71,7 @@ ErrorHandler:
 ' The message treats this error number as a wrong 32/64-bit setup and offers to open a help page.
 ' Any other error is logged. Both paths return False.
 ErrorHandler:
+290:    objRdoSession = Nothing
 300:    If Err.Number = -2147220998 Then
 310:        Dim msgResult As MsgBoxResult = MsgBox("It seems like you have installed the wrong setup (meant for 64 bit Outlook) on your system." & vbCrLf & "To fix this error, refer to KB article #224. Click OK to open this KB article in your web browser", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical, "PeldeNor SharePoint Publisher Helper (Personal)")
 320:        If msgResult = MsgBoxResult.Ok Then
@@ -149,7 +150,7 @@ ErrorHandler:
 
     ''' <summary>
     ''' Builds a filter string as year-month-day plus a fixed time. For example, month 3 and day 7
-    ''' give "03" and "07". The end time 23:59:00 leaves the last 59 seconds of the day outside the
+    ''' give "03" and "07". The end time 23:59:59 keeps the whole last minute of the day inside the
     ''' range. Returns Nothing on error.
     ''' </summary>
     Public Function GetRedemptionFriendlyDate(ByVal dtDate As Date, ByVal blnStart As Boolean) As Object
@@ -160,7 +161,7 @@ ErrorHandler:
 50:     If blnStart Then
 60:         strTime = "00:00:00"
 70:     Else
-80:         strTime = "23:59:00"
+80:         strTime = "23:59:59"
 90:     End If
 100:    strMonth = CStr(Month(dtDate))
 110:    If Len(strMonth) = 1 Then strMonth = "0" & strMonth
