@@ -42,6 +42,10 @@ Partial Public Module mRedemption
 
 ErrorHandler:
 290:    subGlobalErrorHandler(Err, Erl(), "AMTLib.GetEmailAddressFromMailItem", "")
+        ReleaseCOMObject(objSender)
+        objSender = Nothing
+        ReleaseCOMObject(objEmail)
+        objEmail = Nothing
 
 
     End Function
