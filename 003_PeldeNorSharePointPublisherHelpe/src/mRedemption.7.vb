@@ -35,6 +35,7 @@ Partial Public Module mRedemption
 
 130:            If Err.Number <> 0 Then
                     Err.Clear()
+                    On Error GoTo errHandler
                     GoTo NotRedemption
                 End If
 
@@ -327,11 +328,10 @@ ErrHandler:
 270:    End If
 
 280:    objList = Nothing
-290:    objUser = Nothing
-
         On Error Resume Next
         objUser.Cleanup()
         Err.Clear()
+290:    objUser = Nothing
 
         'early exit
 310:    Return strResult
@@ -384,6 +384,7 @@ ErrHandler:
 
                     'guys, this sucks, for some reason if below error exists then a store with no name exists... thanks for the help!
 250:                On Error Resume Next
+                    strStoreName = ""
 260:                strStoreName = objStore.Name
 
 270:                If strStoreName <> strPublicFolderStoreName And strStoreName <> "" Then
@@ -404,6 +405,8 @@ ErrHandler:
 370:                    If objDefaultFolder Is Nothing = False Then
 
 380:                        On Error Resume Next
+                            strFolderPath = ""
+                            strDisplayName = ""
 390:                        strFolderPath = Trim(objDefaultFolder.FolderPath)
 400:                        strDisplayName = objDefaultFolder.Name
 410:                        Err.Clear()
