@@ -54,6 +54,7 @@ Partial Module mRedemption
                 End If
 210:            For Each ouiItem In oufAccount.AllStores
 220:                On Error Resume Next
+                    strName = ""
 230:                strName = ouiItem.Name
                     'assume that the users default folder is needed... not the public or archive that exist as second stores
 240:                If Not (strName = strDefaultMailbox) And Not (strName = "") Then
@@ -103,6 +104,8 @@ Partial Module mRedemption
 Err_Description:
         '
 540:    Call subGlobalErrorHandler(Err, Erl, "GetAllMailboxesPaths", "")
+        Call ReleaseCOMObject(ousRecipient)
+        Call ReleaseCOMObject(oufRoot)
         '
     End Function
 
@@ -294,8 +297,8 @@ Err_Description:
         'v471
         Dim oufFolder
         ' Holds the last segment looked up, so the error message names the level where resolution
-        ' stopped. Errors jump to Clean_Up, which returns Nothing and never shows the message,
-        ' even when blnReportError is set.
+        ' stopped. Errors jump to Clean_Up, which returns Nothing and shows the message when
+        ' blnReportError is set.
         Dim strTemp As String
 60:     strTemp = ""
         '
@@ -337,6 +340,9 @@ Err_Description:
         '
 Clean_Up:
 280:    varArray2 = Nothing
+        If blnReportError Then
+            MsgBox("Cannot access the specified path!" & vbCrLf & "Please make sure it exists and you have the appropriate permission!" & vbCrLf & strTemp, MsgBoxStyle.Critical, "PeldeNor SharePoint Publisher Helper (Personal)")
+        End If
 290:    Exit Function
         '
 Err_Description:
