@@ -42,10 +42,11 @@ Partial Public Module mRedemption
 
 190:        On Error Resume Next
 200:        objOutgoingMail.Send()
-210:        If (Err.Number = -2147467259) Then
+210:        If (Err.Number <> 0) Then
                 ' Probably user cancel sending mail, the error could be:
                 ' "Mail processing error. Invalid recipient."
 220:            Err.Clear()
+                ReleaseCOM(objOutgoingMail)
 230:            Exit Function
 240:        End If
 
@@ -141,16 +142,18 @@ ErrHandler:
 140:        Call subAssignCommonEmailAddressRDO(objOutgoingMail, "")
 150:        On Error Resume Next
 160:        objOutgoingMail.Send()
-170:        If (Err.Number = -2147467259) Then
+170:        If (Err.Number <> 0) Then
                 ' Probably user cancel sending mail, the error could be:
                 ' "Mail processing error. Invalid recipient."
 180:            Err.Clear()
+                ReleaseCOM(objOutgoingMail)
 190:            Exit Function
 200:        End If
 
 210:        MailSentOK = True
 220:    End If
 
+        ReleaseCOM(objOutgoingMail)
 230:    objOutgoingMail = Nothing
 240:    SendOutgoingMailRDO = MailSentOK
 
@@ -246,6 +249,7 @@ ErrHandler:
 
 20:     Dim addr As Object = Nothing
 40:     Dim addressEntries As Object = Nothing
+        Dim found As Object = Nothing
 50:     On Error GoTo ErrHandler
 
 60:     If (Not (StartRdoSession() = False)) Then
@@ -272,6 +276,7 @@ ErrHandler:
 
 250:                    If (LCase(addr.Name) = LCase(strUserOrEmail)) Or (LCase(addr.SMTPAddress) = LCase(strUserOrEmail)) Then
 
+                            found = addr
 320:                        Exit For
 
 350:                    End If
@@ -284,10 +289,10 @@ ErrHandler:
 
 430:    End If
 
-        ' After Exit For, addr holds the matching entry. Each lookup is tried only when the
-        ' previous one returned Nothing, and errors from all three stay suppressed until the
-        ' handler is restored.
-        Return addr
+        ' After Exit For, found holds the matching entry; it stays Nothing when none matches. Each
+        ' lookup is tried only when the previous one returned Nothing, and errors from all three
+        ' stay suppressed until the handler is restored.
+        Return found
 
 440:    Exit Function
 ErrHandler:
