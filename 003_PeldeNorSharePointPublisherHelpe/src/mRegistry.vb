@@ -116,6 +116,7 @@ ErrorHandler:
         ' OpenSubKey returns Nothing, not an error, for a missing path.
         SubKey = ActualKey.OpenSubKey(Key)
         If Not SubKey Is Nothing Then
+            SubKey.Close()
             KeyExists = True
         Else
             KeyExists = False
@@ -144,12 +145,14 @@ ErrorHandler:
         End Select
         SubKey = ActualKey.OpenSubKey(Key)
         If Not SubKey Is Nothing Then
+            SubKey.Close()
             ActualKey.DeleteSubKey(Key)
             ' Reopening confirms the deletion took effect before True is returned.
             SubKey = ActualKey.OpenSubKey(Key)
             If SubKey Is Nothing Then
                 DeleteKey = True
             Else
+                SubKey.Close()
                 DeleteKey = False
             End If
         End If
