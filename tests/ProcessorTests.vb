@@ -152,6 +152,9 @@ Public Class ProcessorTests
         subSetUserDefinedFieldValue(ouiMail.UserProperties, "SharePointList", "Cases")
         subSetUserDefinedFieldValue(ouiMail.UserProperties, "SharePointSite", strSite)
         ouiMail.Subject = "Quarterly report, final"
+        Dim strAddendum As String = Path.Combine(Path.GetTempPath(), "addendum.txt")
+        IO.File.WriteAllText(strAddendum, "content of addendum.txt")
+        ouiMail.Attachments.Add(strAddendum)
         ouiMail.Save()
 
         strMessage = Assert.Single(RunProcessor(Fields(enActionMode.OWA_NEW_APPOINTMENT, ouiMail.EntryID)))
@@ -159,6 +162,8 @@ Public Class ProcessorTests
         Assert.StartsWith(CInt(enActionMode.UPDATE_SUCCESS) & "|", strMessage)
         Assert.Equal("1", ResultFields(strMessage)(2))
         Assert.Equal("Quarterly report, final", ReadItem(1)("Title"))
+        ' The update brings the item's attachments along.
+        Assert.Equal({"content of addendum.txt", "content of notes.txt"}, New cSharePointConnection(strSite, "Cases").GetAttachmentsFromListItem(1, True, "").Values.Select(Function(a) IO.File.ReadAllText(a.FileLocalPath)).OrderBy(Function(s) s))
     End Sub
 
     <Fact>

@@ -189,10 +189,10 @@ Public Function GetSharePointDateCAML(dtDate As Date) As String
     On Error Resume Next
     Dim strResult As String
     strResult = ""
-    ' The Date is turned into text and parsed back under the current culture, where ":" in the
-    ' pattern becomes that culture's time separator. The invariant retry below runs only if this
+    ' The Date is turned into text and parsed back under the current culture, then written with
+    ' invariant separators. The invariant retry below runs only if this
     ' parse throws.
-    strResult = DateTime.Parse(dtDate).ToString(SHAREPOINT_DATE_FORMAT)
+    strResult = DateTime.Parse(dtDate).ToString(SHAREPOINT_DATE_FORMAT, System.Globalization.DateTimeFormatInfo.InvariantInfo)
 
     If err.Number Then
         err.Clear()
@@ -412,7 +412,7 @@ Public Function ChoicesValuesSP(strName As String, strDisplayName As String, ByV
 
         ' The first entry becomes the default even when blank; blank entries are left out of
         ' CHOICES only.
-        strResult = strResult & "<Default>" & VarList(0) & "</Default><CHOICES>"
+        strResult = strResult & "<Default>" & fncHTMLEncode(VarList(0)) & "</Default><CHOICES>"
         Dim strChoice As String
         For Each strChoice In VarList
             If Trim(strChoice) <> "" Then
@@ -633,10 +633,11 @@ Public Function UpdateCaseBodyInSharePoint(TicketID As Integer _
     Dim objSharePoint As cSharePointConnection
     Dim SharePointItem As Microsoft.SharePoint.Client.ListItem = Nothing
     errMessage = ""
-    blnResult = True
+    blnResult = False
     Dim dicFieldsToBeSent As New Dictionary(Of String, cNameValuePair)
     objSharePoint = ConnectToSharePointListCommonCode()
     If Not objSharePoint Is Nothing Then
+        blnResult = True
         strListName = objSharePoint.ListName
         strGUID = objSharePoint.ListGUID
 
@@ -674,6 +675,7 @@ Public Function UpdateCaseBodyInSharePoint(TicketID As Integer _
 
             ' With no non-blank body, nothing is sent and attachments are not processed either.
             If dicFieldsToBeSent.Count > 0 Then
+                blnResult = False
                 SharePointItem = objSharePoint.UpdateListItems(TicketID, dicFieldsToBeSent, blnSharePointItemIDUpdated, lngSharePointItemCount, errMessage)
                 If SharePointItem IsNot Nothing Then
                     blnResult = True
@@ -758,6 +760,7 @@ Public Function PerformSharePointOperation(ByRef ActionMode As SharePointActionM
 
     ElseIf ActionMode = SharePointActionMode.UpdateListItem Then
         SharePointItem = objSharepoint.UpdateListItems(ExistingTicketID, dicFieldsToUpdate, blnSharePointItemIDUpdated, intNewTicketID, errorMessage)
+        blnDeleteOperationSuccess = SharePointItem IsNot Nothing
         ' An update may come back with a different item ID. When it does, that ID is the one
         ' returned and the one used for the attachment steps.
         If intNewTicketID > 0 Then ExistingTicketID = intNewTicketID
@@ -769,7 +772,7 @@ Public Function PerformSharePointOperation(ByRef ActionMode As SharePointActionM
     End If
 
     ' The attachment work below runs only when blnDeleteOperationSuccess is True. In this function
-    ' only the delete call sets it directly, and the same variable is also passed to
+    ' the delete and update calls set it directly, and the same variable is also passed to
     ' AddNewListItem. If it stays False, the function returns 0 and leaves attachments untouched.
     If blnDeleteOperationSuccess Then
 
@@ -1109,10 +1112,16 @@ Public Function CopyAttachmentsToTicket(ByRef ouiSource As Object _
                 On Error Resume Next
                 strSavedFileName = getSharePointFriendlyFileName(objAttachment.FileName)
                 strSourceFileName = strTicketAttachmentFolder & "\" & strSavedFileName
+                Dim intSuffix As Integer = 0
+                Dim strBaseName As String = strSavedFileName
+                Do While My.Computer.FileSystem.FileExists(strSourceFileName)
+                    intSuffix = intSuffix + 1
+                    strSavedFileName = getSharePointFriendlyFileName(intSuffix & "-" & strBaseName)
+                    strSourceFileName = strTicketAttachmentFolder & "\" & strSavedFileName
+                Loop
 
-                ' Two attachments whose cleaned names match share one path. The later save
-                ' replaces the file on disk, while the dictionary keeps the first entry's size and
-                ' CID.
+                ' Two attachments whose cleaned names match would share one path, so the later
+                ' one is given a numbered name and saved beside the first.
                 If My.Computer.FileSystem.FileExists(strSourceFileName) Then
                     My.Computer.FileSystem.DeleteFile(strSourceFileName)
                 End If
@@ -1542,7 +1551,7 @@ Public Function StripIllegalXMLChars(ByVal Content As String) As String
     Dim Regex_String As String = String.Empty
     ' Matches the text "#x" followed by a hex code, ignoring case. For example, "#x7F", "#x86" and
     ' "#x1FFFE" are removed, while "#x85" and "#x41" are kept.
-    Regex_String = "#x((10?|[2-F])FFF[EF]|FDD[0-9A-F]|7F|8[0-46-9A-F]9[0-9A-F])"
+    Regex_String = "#x((10?|[2-F])FFF[EF]|FDD[0-9A-F]|7F|8[0-46-9A-F]|9[0-9A-F])"
 
     Dim Regex_Xml As New System.Text.RegularExpressions.Regex( _
         Regex_String, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
