@@ -203,4 +203,23 @@ Public Class HelperTests
         Assert.Equal(SPAuthenticationMode.Forms, AuthenticationMode)
     End Sub
 
+    <Fact>
+    Public Sub ErrorReportNamesTheException()
+        Dim strReport As String = ""
+        Using objDialogs As New Dialogs(
+            Function(frm)
+                strReport = frm.Controls.Find("txtReport", True)(0).Text
+                Return DialogResult.Cancel
+            End Function)
+
+            ' A stored record with one field where nine are read.
+            Call New cConfiguredLists().FromString("Inbox")
+
+            Assert.Single(objDialogs.Seen)
+        End Using
+        Assert.Contains("In Function: ConfiguredLists.SetString", strReport)
+        Assert.Contains("ToString :System.IndexOutOfRangeException", strReport)
+        Assert.DoesNotContain("Source: " & vbCrLf, strReport)
+    End Sub
+
 End Class

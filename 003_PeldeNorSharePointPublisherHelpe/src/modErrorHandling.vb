@@ -9,7 +9,7 @@ Public Module modErrorHandling
    Private fErrorReport As New frmErrorReport()
 
    ''' <summary>
-   ''' Only the first character of the OS version is read, so "6.1.7601" gives 6 and the function
+   ''' Only the major part of the OS version is read, so "6.1.7601" gives 6 and the function
    ''' returns True.
    ''' </summary>
    Public Function IsWindowsOS6AndAbove() As Boolean
@@ -19,7 +19,7 @@ Public Module modErrorHandling
       blnReturn = False
 
 30:   Dim intOS As Integer
-40:   intOS = Left(My.Computer.Info.OSVersion, 1)
+40:   intOS = CInt(Split(My.Computer.Info.OSVersion, ".")(0))
 
 50:   If intOS > 5 Then
 60:      blnReturn = True
@@ -70,8 +70,8 @@ PROC_ERR:
 
    ''' <summary>
    ''' Err is read here, before On Error Resume Next, because that statement clears Err and the
-   ''' description and number would be lost. intErrorLine is the caller's Erl, so it is 0 unless the
-   ''' failing line has a line number.
+   ''' description, number, source and exception would be lost. intErrorLine is the caller's Erl,
+   ''' so it is 0 unless the failing line has a line number.
    ''' </summary>
    Public Sub subGlobalErrorHandler(ByVal ErrObject As ErrObject, ByVal intErrorLine As Integer, _
     ByVal strSubRoutine As String, Optional AdditionalInfo As String = "")
@@ -86,10 +86,11 @@ PROC_ERR:
 
 60:   strExceptionString = "Exception Description: " & Err.Description & vbCrLf
 70:   strExceptionString &= "Exception Number: " & Err.Number & vbCrLf
+      Dim strSource As String = Err.Source
 
-80:   On Error Resume Next
+80:   ex = Err.GetException()
 
-90:   ex = Err.GetException()
+90:   On Error Resume Next
 
 100:  If Not ex Is Nothing Then
 110:     Dim objException As Exception = ex
@@ -100,7 +101,7 @@ PROC_ERR:
 160:     strServerExceptionString &= "ToString :" & objException.ToString & vbCrLf
 170:     objException = Nothing
 
-180:     Dim spoException As ServerException = TryCast(Err.GetException(), ServerException)
+180:     Dim spoException As ServerException = TryCast(ex, ServerException)
 190:     If Not spoException Is Nothing Then
 200:        Dim objServerException As ServerException = spoException
 210:        strError = "Server Error Code :" & objServerException.ServerErrorCode & vbCrLf
@@ -115,7 +116,7 @@ PROC_ERR:
 280:  strErrorString &= "In Outlook version: " & CStr(intOutlookVersion) & " (" & GetOutlookBitness() & ")" & vbCrLf
 290:  strErrorString &= "At Line: " & CStr(intErrorLine) & vbCrLf
 300:  strErrorString &= "In Function: " & strSubRoutine & vbCrLf
-310:  strErrorString &= "Source: " & Err.Source & vbCrLf
+310:  strErrorString &= "Source: " & strSource & vbCrLf
 320:  strErrorString &= strExceptionString
 330:  strErrorString &= strServerExceptionString
 340:  strErrorString &= strError
@@ -132,6 +133,7 @@ PROC_ERR:
 440:  End With
 450:  On Error Resume Next
 
+      fErrorReport.Dispose()
 460:  fErrorReport = Nothing
 
       GoTo PROC_EXIT
@@ -164,12 +166,12 @@ PROC_ERR:
 100:        On Error Resume Next
 110:        .Save()
 120:        .Display()
-130:        Err.Clear()
 140:     End With
          oItem = Nothing
 150:     If Err.Number <> 0 Then
 160:        MsgBox("Failed to send error email using MS Outlook!", vbCritical, "PeldeNor SharePoint Publisher Helper (Personal)")
 170:     End If
+130:     Err.Clear()
 180:  End If
 190:  oItem = Nothing
    End Sub
