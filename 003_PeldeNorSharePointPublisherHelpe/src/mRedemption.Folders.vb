@@ -18,13 +18,13 @@ Partial Module mRedemption
         Dim oufFolder
         ' A second RDO session bound to Outlook's own MAPI session, so both see the same profile.
         ' It is released once all accounts are listed.
-        Dim oufRoot
-        Dim oufAccount
+        Dim objSession
+        Dim objAccount
         ' Each store of the account. The folder variable is reset after every store so that a
         ' failed GetDefaultFolder call, ignored under On Error Resume Next, cannot reuse the
         ' previous store's folder.
-        Dim ouiItem
-        Dim ousRecipient
+        Dim objStore
+        Dim objAccounts
 
         Dim strName As String
         Dim strFolderPath As String
@@ -35,35 +35,35 @@ Partial Module mRedemption
         Dim tempReturn As String
         ' Holds the public folders store name, so that store is skipped. It is not reset per
         ' account, so an account without a public store keeps the previous account's name.
-        Dim strDefaultMailbox As String
+        Dim strPublicFolderStoreName As String
 
 
 110:    tempReturn = ""
 
         '
-120:    oufRoot = RedemptionLoaded.new_RDOSession
-130:    oufRoot.AuthKey = REDEMPTIONKEY
-140:    oufRoot.MAPIOBJECT = oua.Session.MAPIOBJECT
+120:    objSession = RedemptionLoaded.new_RDOSession
+130:    objSession.AuthKey = REDEMPTIONKEY
+140:    objSession.MAPIOBJECT = oua.Session.MAPIOBJECT
         '- Copy personal folders pointer
-150:    ousRecipient = oufRoot.Accounts
+150:    objAccounts = objSession.Accounts
         '
-160:    For Each oufAccount In ousRecipient
-170:        If oufAccount.AccountType = 3 Then
-180:            If oufAccount.PublicFoldersStore IsNot Nothing Then
-190:                strDefaultMailbox = oufAccount.PublicFoldersStore.Name
+160:    For Each objAccount In objAccounts
+170:        If objAccount.AccountType = 3 Then
+180:            If objAccount.PublicFoldersStore IsNot Nothing Then
+190:                strPublicFolderStoreName = objAccount.PublicFoldersStore.Name
                 End If
-210:            For Each ouiItem In oufAccount.AllStores
+210:            For Each objStore In objAccount.AllStores
 220:                On Error Resume Next
                     strName = ""
-230:                strName = ouiItem.Name
+230:                strName = objStore.Name
                     'assume that the users default folder is needed... not the public or archive that exist as second stores
-240:                If Not (strName = strDefaultMailbox) And Not (strName = "") Then
+240:                If Not (strName = strPublicFolderStoreName) And Not (strName = "") Then
                         '
 260:                    On Error Resume Next
 270:                    If Not blnSentFolder Then
-280:                        oufFolder = ouiItem.GetDefaultFolder(6)
+280:                        oufFolder = objStore.GetDefaultFolder(6)
                         Else
-300:                        oufFolder = ouiItem.GetDefaultFolder(5)
+300:                        oufFolder = objStore.GetDefaultFolder(5)
                         End If
 320:                    Err.Clear()
 330:                    On Error GoTo Err_Description
@@ -91,11 +91,11 @@ Partial Module mRedemption
             '
         Next
         '
-480:    ReleaseCOMObject(ousRecipient)
-490:    ousRecipient = Nothing
+480:    ReleaseCOMObject(objAccounts)
+490:    objAccounts = Nothing
         '
-500:    ReleaseCOMObject(oufRoot)
-510:    oufRoot = Nothing
+500:    ReleaseCOMObject(objSession)
+510:    objSession = Nothing
         '
 520:    GetAllMailboxesPaths = tempReturn
         '
@@ -104,8 +104,8 @@ Partial Module mRedemption
 Err_Description:
         '
 540:    Call subGlobalErrorHandler(Err, Erl, "GetAllMailboxesPaths", "")
-        Call ReleaseCOMObject(ousRecipient)
-        Call ReleaseCOMObject(oufRoot)
+        Call ReleaseCOMObject(objAccounts)
+        Call ReleaseCOMObject(objSession)
         '
     End Function
 
