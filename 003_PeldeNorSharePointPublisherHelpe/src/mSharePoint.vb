@@ -724,7 +724,7 @@ Public Function PerformSharePointOperation(ByRef ActionMode As SharePointActionM
 
     Dim blnSharePointItemIDUpdated As Boolean = False
     Dim errorMessage As String = ""
-    Dim blnDeleteOperationSuccess As Boolean = False
+    Dim blnOperationSuccess As Boolean = False
     Dim intNewTicketID As Integer = 0
     Dim SharePointItem As Microsoft.SharePoint.Client.ListItem = Nothing
     Dim objSharepoint As cSharePointConnection = Nothing
@@ -749,7 +749,7 @@ Public Function PerformSharePointOperation(ByRef ActionMode As SharePointActionM
     ' its place and written to the registry.
     strActualInnerListName = ""
     If ActionMode = SharePointActionMode.NewLisItem Then
-        SharePointItem = objSharepoint.AddNewListItem(dicFieldsToUpdate, blnDeleteOperationSuccess, errorMessage)
+        SharePointItem = objSharepoint.AddNewListItem(dicFieldsToUpdate, blnOperationSuccess, errorMessage)
         If SharePointItem IsNot Nothing Then
             intNewTicketID = SharePointItem.Id
         End If
@@ -760,21 +760,21 @@ Public Function PerformSharePointOperation(ByRef ActionMode As SharePointActionM
 
     ElseIf ActionMode = SharePointActionMode.UpdateListItem Then
         SharePointItem = objSharepoint.UpdateListItems(ExistingTicketID, dicFieldsToUpdate, blnSharePointItemIDUpdated, intNewTicketID, errorMessage)
-        blnDeleteOperationSuccess = SharePointItem IsNot Nothing
+        blnOperationSuccess = SharePointItem IsNot Nothing
         ' An update may come back with a different item ID. When it does, that ID is the one
         ' returned and the one used for the attachment steps.
         If intNewTicketID > 0 Then ExistingTicketID = intNewTicketID
 
     ElseIf ActionMode = SharePointActionMode.DeleteListItem Then
         'The order of delete operation is important. We cannot use any operator that requires the record data to exist on the backend Sharepoint list
-        blnDeleteOperationSuccess = objSharepoint.DeleteListItem(ExistingTicketID)
+        blnOperationSuccess = objSharepoint.DeleteListItem(ExistingTicketID)
 
     End If
 
-    ' The attachment work below runs only when blnDeleteOperationSuccess is True. In this function
+    ' The attachment work below runs only when blnOperationSuccess is True. In this function
     ' the delete and update calls set it directly, and the same variable is also passed to
     ' AddNewListItem. If it stays False, the function returns 0 and leaves attachments untouched.
-    If blnDeleteOperationSuccess Then
+    If blnOperationSuccess Then
 
         If strActualInnerListName = "" Then strActualInnerListName = strListName
 
