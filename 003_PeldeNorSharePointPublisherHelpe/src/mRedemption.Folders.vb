@@ -61,9 +61,9 @@ Partial Module mRedemption
                         '
 260:                    On Error Resume Next
 270:                    If Not blnSentFolder Then
-280:                        oufFolder = objStore.GetDefaultFolder(6)
+280:                        oufFolder = objStore.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox)
                         Else
-300:                        oufFolder = objStore.GetDefaultFolder(5)
+300:                        oufFolder = objStore.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderSentMail)
                         End If
 320:                    Err.Clear()
 330:                    On Error GoTo Err_Description

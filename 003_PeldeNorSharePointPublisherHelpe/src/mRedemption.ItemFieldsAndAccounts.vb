@@ -393,9 +393,9 @@ ErrHandler:
 
 290:                    On Error Resume Next
 300:                    If blnSentFolder = False Then
-310:                        objDefaultFolder = objStore.GetDefaultFolder(6)
+310:                        objDefaultFolder = objStore.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderInbox)
 320:                    Else
-330:                        objDefaultFolder = objStore.GetDefaultFolder(5) 'sent items
+330:                        objDefaultFolder = objStore.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderSentMail) 'sent items
 340:                    End If
 
 350:                    Err.Clear()
