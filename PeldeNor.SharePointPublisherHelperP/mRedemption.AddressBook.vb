@@ -28,7 +28,7 @@ Partial Public Module mRedemption
 200:        End If
 
 210:        If InStr(1, strAddress1, "@") = 0 Then
-220:            strAddress1 = objSender.Fields(&H39FE001E)
+220:            strAddress1 = objSender.Fields(PR_SMTP_ADDRESS_A)
 230:        End If
 240:    End If
 250:    GetEmailAddressFromMailItem = strAddress1

@@ -40,7 +40,7 @@ Public Module mRedemption
                         ' The address falls back through three tags in order, and the first one
                         ' that is non-blank after Trim wins. Only Email is trimmed; every other
                         ' field is copied as read.
-                        .Email = Trim(objAddressEntry.Fields(&H39FE001E))
+                        .Email = Trim(objAddressEntry.Fields(PR_SMTP_ADDRESS_A))
 
                         If .Email = "" Then
                             .Email = Trim(objAddressEntry.Fields(&H800F101E))
@@ -50,7 +50,7 @@ Public Module mRedemption
                         End If
 
 
-                        .Company = objAddressEntry.Fields(&H3A16001E)
+                        .Company = objAddressEntry.Fields(PR_COMPANY_NAME_A)
                         .Account = objAddressEntry.Fields(&H3A00001E)
                         .Anniversary = objAddressEntry.Fields(&H3A410040)
                         .AssistantName = objAddressEntry.Fields(&H3A30001E)
@@ -67,8 +67,8 @@ Public Module mRedemption
 
                         .BusinessFaxNumber = objAddressEntry.Fields(&H3A24001E)
                         .BusinessHomePage = objAddressEntry.Fields(&H3A51001E)
-                        .BusinessTelephoneNumber = objAddressEntry.Fields(&H3A08001E)
-                        .Business2TelephoneNumber = objAddressEntry.Fields(&H3A1B001E)
+                        .BusinessTelephoneNumber = objAddressEntry.Fields(PR_BUSINESS_TELEPHONE_NUMBER_A)
+                        .Business2TelephoneNumber = objAddressEntry.Fields(PR_BUSINESS2_TELEPHONE_NUMBER_A)
 
                         .CallbackTelephoneNumber = objAddressEntry.Fields(&H3A02001E)
                         .CarTelephoneNumber = objAddressEntry.Fields(&H3A1E001E)
@@ -98,7 +98,7 @@ Public Module mRedemption
                         .HomeAddressStreet = objAddressEntry.Fields(&H3A5D001E)
 
                         .HomeFaxNumber = objAddressEntry.Fields(&H3A25001E)
-                        .HomeTelephoneNumber = objAddressEntry.Fields(&H3A09001E)
+                        .HomeTelephoneNumber = objAddressEntry.Fields(PR_HOME_TELEPHONE_NUMBER_A)
 
                         .Initials = objAddressEntry.Fields(&H3A0A001E)
                         .ISDNNumber = objAddressEntry.Fields(&H3A2D001E)
@@ -115,7 +115,7 @@ Public Module mRedemption
                         .MessageClass = objAddressEntry.Fields(&H1A001E)
 
                         .MiddleName = objAddressEntry.Fields(&H3A44001E)
-                        .MobileTelephoneNumber = objAddressEntry.Fields(&H3A1C001E)
+                        .MobileTelephoneNumber = objAddressEntry.Fields(PR_MOBILE_TELEPHONE_NUMBER_A)
 
                         .NickName = objAddressEntry.Fields(&H3A4F001E)
 
@@ -133,7 +133,7 @@ Public Module mRedemption
                         .PagerNumber = objAddressEntry.Fields(&H3A21001E)
 
                         .PersonalHomePage = objAddressEntry.Fields(&H3A50001E)
-                        .PrimaryTelephoneNumber = objAddressEntry.Fields(&H3A1A001E)
+                        .PrimaryTelephoneNumber = objAddressEntry.Fields(PR_PRIMARY_TELEPHONE_NUMBER_A)
                         .Profession = objAddressEntry.Fields(&H3A46001E)
 
                         .RadioTelephoneNumber = objAddressEntry.Fields(&H3A1D001E)

@@ -227,7 +227,7 @@ errHandler:
 
 140:            If strFromAddress <> "" Then
 150:                If InStr(1, strFromAddress, "@") = 0 Then
-160:                    strFromAddress = objSafeSender.Fields(&H39FE001E)
+160:                    strFromAddress = objSafeSender.Fields(PR_SMTP_ADDRESS_A)
 170:                End If
 180:            End If
 
