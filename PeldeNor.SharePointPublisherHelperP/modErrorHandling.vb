@@ -93,20 +93,16 @@ PROC_ERR:
 90:   On Error Resume Next
 
 100:  If Not ex Is Nothing Then
-110:     Dim objException As Exception = ex
-120:     strServerExceptionString = "Message :" & objException.Message & vbCrLf
-130:     strServerExceptionString &= "HRESULT :" & objException.HResult & vbCrLf
-140:     strServerExceptionString &= "Source :" & objException.Source & vbCrLf
-150:     strServerExceptionString &= "StackTrace :" & objException.StackTrace & vbCrLf
-160:     strServerExceptionString &= "ToString :" & objException.ToString & vbCrLf
-170:     objException = Nothing
+120:     strServerExceptionString = "Message :" & ex.Message & vbCrLf
+130:     strServerExceptionString &= "HRESULT :" & ex.HResult & vbCrLf
+140:     strServerExceptionString &= "Source :" & ex.Source & vbCrLf
+150:     strServerExceptionString &= "StackTrace :" & ex.StackTrace & vbCrLf
+160:     strServerExceptionString &= "ToString :" & ex.ToString & vbCrLf
 
 180:     Dim spoException As ServerException = TryCast(ex, ServerException)
 190:     If Not spoException Is Nothing Then
-200:        Dim objServerException As ServerException = spoException
-210:        strError = "Server Error Code :" & objServerException.ServerErrorCode & vbCrLf
-220:        strError &= "Server To String :" & objServerException.ToString & vbCrLf
-230:        objServerException = Nothing
+210:        strError = "Server Error Code :" & spoException.ServerErrorCode & vbCrLf
+220:        strError &= "Server To String :" & spoException.ToString & vbCrLf
          End If
 240:     spoException = Nothing
 250:  End If
