@@ -19,8 +19,9 @@ Imports System.Linq
 ''' </summary>
 Public Class cCSOM
     ''' <summary>
-    ''' Stays Nothing until AuthenticateCredential builds it. It is rebuilt only when it is Nothing
-    ''' or when AuthenticationMode differs from PreviousAuthenticationMode.
+    ''' Stays Nothing until AuthenticateCredential builds it. It is rebuilt when it is Nothing, when a
+    ''' retry brings the credentials just entered, or when AuthenticationMode differs from
+    ''' PreviousAuthenticationMode.
     ''' </summary>
     Private context As ClientContext = Nothing
     ''' <summary>
