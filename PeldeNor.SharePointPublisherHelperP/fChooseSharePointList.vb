@@ -76,7 +76,7 @@ L0:
         On Error GoTo L1
         ' This stays True for the whole retrieval. DoEvents and the write to txtSiteURL.Text can
         ' raise events that call ShowAllSharePointLists, and this flag makes them return early. It
-        ' is cleared at L0.
+        ' is cleared at L0, and at L1 after an error.
         blnAlreadyLoaded = True
         Dim objTopLevelSiteInfo As Dictionary(Of String, cField) = Nothing
         Dim objInnerInfo As Dictionary(Of String, cField) = Nothing
@@ -237,8 +237,8 @@ L0:
 
         lblWarning.Text = ""
 
-' Both the early exits (GoTo L0) and normal completion end here. So the reentry flag and the
-' progress display are always reset unless an error jumps to L1.
+' Both the early exits (GoTo L0) and normal completion end here, so the reentry flag and the
+' progress display are reset; L1 resets them after an error.
 L0:         'Disposing objects
         objSharePointTest = Nothing
         blnAlreadyLoaded = False
