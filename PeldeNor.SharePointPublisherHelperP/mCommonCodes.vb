@@ -1033,9 +1033,7 @@ L1:
         '40
         If objTeamSettings.intHideProgressBar = 0 Then
             '50
-            If Not fProgressDialog Is Nothing Then
-                EndProgressDialog()
-            End If
+            EndProgressDialog()
             fProgressDialog = New frmProgressDialog
             '60
             fProgressDialog.pb.Visible = True
