@@ -1122,9 +1122,6 @@ Public Function CopyAttachmentsToTicket(ByRef ouiSource As Object _
 
                 ' Two attachments whose cleaned names match would share one path, so the later
                 ' one is given a numbered name and saved beside the first.
-                If My.Computer.FileSystem.FileExists(strSourceFileName) Then
-                    My.Computer.FileSystem.DeleteFile(strSourceFileName)
-                End If
                 objAttachment.SaveAsFile(strSourceFileName)
 
                 err.Clear()
