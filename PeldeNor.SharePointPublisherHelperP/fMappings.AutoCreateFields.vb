@@ -48,9 +48,7 @@ Partial Public Class fMappings
         TargetOutlookFieldName = ""
         ' From here the candidate columns are the list's fields minus those already used by a grid
         ' row (removed below), so auto-matching cannot pair one column with two Outlook fields.
-        For Each tFieldKey As String In objListFields.dicList.Keys
-            objSharePointFieldsTemp.dicList.Add(tFieldKey, objListFields.dicList.Item(tFieldKey))
-        Next
+        objSharePointFieldsTemp.dicList = New Dictionary(Of String, cSharePointField)(objListFields.dicList)
 
         Dim tSharePointFieldName = ""
 
