@@ -948,7 +948,7 @@ L3:
     End Sub
     '520
     Private Sub CopyMoveProcessedItemToSubfolder(ByRef oufFolder As Microsoft.Office.Interop.Outlook.MAPIFolder, _
-                                                 ByRef ouiItem As Microsoft.Office.Interop.Outlook.MailItem, _
+                                                 ByRef ouiItem As Object, _
                                                  ByVal blnMove As Boolean)
         '550
         On Error GoTo L1

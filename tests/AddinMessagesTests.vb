@@ -227,6 +227,26 @@ Public Class AddinMessagesTests
     End Sub
 
     ''' <summary>
+    ''' A published task, like a mail, is moved into the Published Items subfolder of its own folder.
+    ''' </summary>
+    <Fact>
+    Public Sub PublishedTaskIsMovedToItsFoldersPublishedItems()
+        Call New cGlobalSettings With {.intMoveCopyProcessedItemsTo = 2}.WriteSettings()
+        Using objSession As New AddinSession, objDialogs As New Dialogs()
+            Dim oufTasks As Outlook.MAPIFolder = objSession.oua.GetNamespace("MAPI").GetDefaultFolder(Outlook.OlDefaultFolders.olFolderTasks)
+            Dim ouiTask As Object = oufTasks.Items.Add("IPM.Task")
+            ouiTask.Subject = "Call the printer"
+            ouiTask.Save()
+
+            objSession.Answer(mVariables.enActionMode.BATCH_UPDATE_SUCCESS, ouiTask.EntryID, oufTasks.StoreID, 7, GetKeyName(AddinSession.SITE, "Tasks"), 0, 3, 0, 0)
+
+            Assert.Equal(0, oufTasks.Items.Count)
+            Assert.Equal("Call the printer", oufTasks.Folders("Published Items").Items(1).Subject)
+            Assert.Empty(objDialogs.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Removed from SharePoint, the item loses its ID, subject tag and link as Reset takes them,
     ''' and is deleted when the settings say so.
     ''' </summary>
