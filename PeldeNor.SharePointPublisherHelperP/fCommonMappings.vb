@@ -999,7 +999,7 @@ L0:
 390:            objOutlookFields.GetAppontmentFields()
 400:        ElseIf strCustomMessageClass = "IPM.Task" Then
 410:            objOutlookFields.GetTaskFields()
-420:        ElseIf strCustomMessageClass = "IPM.Journal" Then
+420:        ElseIf strCustomMessageClass = "IPM.Activity" Then
 430:            objOutlookFields.GetJournalFields()
 440:        ElseIf strCustomMessageClass = "IPM.Contact" Then
 450:            objOutlookFields.GetContactFields()
@@ -1013,7 +1013,7 @@ L0:
 530:                objOutlookFields.GetAppontmentFields()
 540:            ElseIf InStr(strCustomMessageClass, "IPM.Task") > 0 Then
 550:                objOutlookFields.GetTaskFields()
-560:            ElseIf InStr(strCustomMessageClass, "IPM.Journal") > 0 Then
+560:            ElseIf InStr(strCustomMessageClass, "IPM.Activity") > 0 Then
 570:                objOutlookFields.GetJournalFields()
 580:            ElseIf InStr(strCustomMessageClass, "IPM.Contact") > 0 Then
 590:                objOutlookFields.GetContactFields()
@@ -1538,7 +1538,7 @@ L1:
         Dim strSharePointFieldName As String
         Dim blnIsText As Boolean
 
-180:    objSharePointList = Me.objListFields
+180:    objSharePointList.dicList = New Dictionary(Of String, cSharePointField)(Me.objListFields.dicList)
 
 190:    For Row = 0 To (FPS.ActiveSheet.RowCount - 1)
 200:        strItem = FPS.ActiveSheet.GetText(Row, 0)
@@ -1811,7 +1811,8 @@ L1:
 1860:       For Each objOutlookField In objSelectedFields.dicList.Values
 1870:           For Row = 0 To (FPS.ActiveSheet.RowCount - 1)
 1880:               If FPS.ActiveSheet.GetText(Row, 0) = objOutlookField.FieldName Then
-1890:                   FPS.ActiveSheet.SetText(Row, 2, objFieldsTobeCreated.Item(objOutlookField.FieldName))
+                    ' A field with no candidate name keeps its blank cell.
+1890:                   If objFieldsTobeCreated.ContainsKey(objOutlookField.FieldName) Then FPS.ActiveSheet.SetText(Row, 2, objFieldsTobeCreated.Item(objOutlookField.FieldName))
 1900:                   Exit For
 1910:               End If
 1920:           Next

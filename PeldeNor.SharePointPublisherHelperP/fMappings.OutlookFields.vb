@@ -55,7 +55,7 @@ Partial Public Class fMappings
 390:            objOutlookFields.GetAppontmentFields()
 400:        ElseIf strCustomMessageClass = "IPM.Task" Then
 410:            objOutlookFields.GetTaskFields()
-420:        ElseIf strCustomMessageClass = "IPM.Journal" Then
+420:        ElseIf strCustomMessageClass = "IPM.Activity" Then
 430:            objOutlookFields.GetJournalFields()
 440:        ElseIf strCustomMessageClass = "IPM.Contact" Then
 450:            objOutlookFields.GetContactFields()
@@ -72,7 +72,7 @@ Partial Public Class fMappings
 520:                objOutlookFields.GetAppontmentFields()
 530:            ElseIf InStr(strCustomMessageClass, "IPM.Task") > 0 Then
 540:                objOutlookFields.GetTaskFields()
-550:            ElseIf InStr(strCustomMessageClass, "IPM.Journal") > 0 Then
+550:            ElseIf InStr(strCustomMessageClass, "IPM.Activity") > 0 Then
 560:                objOutlookFields.GetJournalFields()
 570:            ElseIf InStr(strCustomMessageClass, "IPM.Contact") > 0 Then
 580:                objOutlookFields.GetContactFields()

@@ -136,11 +136,14 @@ Public Class FormsTests
             Click(fCommonList, "cmdEditLink")
             fChooseList = New fChooseSharePointList
             fCommonMappingDialog = New fCommonMappings
-            fCommonMappingDialog.ConfigureListSetting = GetConfigureObjectFromDictionary(SelectedKey, CommonConfiguredLists)
+            objSelectedConfigureList = GetConfigureObjectFromDictionary(SelectedKey, CommonConfiguredLists)
+            fCommonMappingDialog.ConfigureListSetting = objSelectedConfigureList
             fCommonMappingDialog.LoadForm()
             fCommonMappingDialog.Show()
 
             Assert.Equal({" ", "[NEW LIST FIELD]", "From whom", "Title"}, Choose(Grid(fCommonMappingDialog), "SenderName", "From whom"))
+            ' New columns asked for and the field chooser cancelled: the mapped columns stay the list's.
+            CType(GetType(fCommonMappings).GetProperty("ForTheFollowingFieldsToolStripMenuItem", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fCommonMappingDialog), ToolStripMenuItem).PerformClick()
             Click(fCommonMappingDialog, "cmdSave")
             subShutdownRdoSession()
         End Using
@@ -150,6 +153,28 @@ Public Class FormsTests
         Dim objMappings = objRead.objConfiguredListsMail.DicList(GetKeyName(strSite, "Cases")).Mappings
         Assert.Equal({"From_x0020_whom", "Title"}, {objMappings.GetSharePointField("SenderName"), objMappings.GetSharePointField("Subject")})
         Assert.Equal(2, objMappings.dicList.Count)
+    End Sub
+
+    ''' <summary>
+    ''' A custom journal form, built on the journal's class IPM.Activity, offers the journal's fields.
+    ''' </summary>
+    <Fact>
+    Public Sub ACustomJournalFormOffersTheJournalsFields()
+        Using objDialogs As New Dialogs(AddressOf Answer)
+            NewList()
+            StartProcessor()
+            DefaultFolderMode = enDefaultFolderMode.JournalFolder
+            fChooseList = New fChooseSharePointList
+            fCommonMappingDialog = New fCommonMappings
+            fCommonMappingDialog.ConfigureListSetting = New cConfiguredList With {.ListSiteURL = strSite, .ListName = "Cases", .ListGUID = strGUID,
+                .strFormType = "2", .strMailPostType = "0", .strMessageClass = "Call", .Mappings = New cMappings}
+            fCommonMappingDialog.LoadForm()
+            fCommonMappingDialog.Show()
+
+            Assert.Contains("BillingInformation", Grid(fCommonMappingDialog).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+            fCommonMappingDialog.Close()
+            subShutdownRdoSession()
+        End Using
     End Sub
 
     <Fact>
