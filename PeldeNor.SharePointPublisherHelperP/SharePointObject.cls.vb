@@ -324,19 +324,11 @@ L0:
     End Function
 
     ''' <summary>
-    ''' Resolves the list from ListGUID or ListName, the same way as the overload above.
+    ''' The list named by its site and server-relative address, through a connection of its own.
     ''' </summary>
     Public Function GetAttachmentsFromListItem(ServerRelativeUrl As String, SiteUrl As String, itemID As Integer, Optional blnDownloadFiles As Boolean = False, Optional ByRef strDownloadedAttachmentFolder As String = "") As Dictionary(Of String, SharePointAttachment)
 10:     On Error GoTo L0
-20:     If blnAuthenticated Then
-30:         Dim strListName As String
-40:         If ListGUID <> "" Then
-50:             strListName = ListGUID
-60:         Else
-70:             strListName = ListName
-80:         End If
-90:         Return objCSOM.GetAttachmentsFromListItem(strListName, itemID, blnDownloadFiles, strDownloadedAttachmentFolder)
-        End If
+90:     Return New cSharePointConnection(SiteUrl, ServerRelativeUrl).GetAttachmentsFromListItem(itemID, blnDownloadFiles, strDownloadedAttachmentFolder)
 110:    Exit Function
 L0:
 120:    subGlobalErrorHandler(Err, Erl, "SharePointObject.GetAttachmentsFromListItem", "")

@@ -1866,12 +1866,16 @@ ERROR_HANDLER:
 
     End Function
     ''' <summary>
-    ''' The list by its id when strList holds one, else by its title, as the members above find it.
+    ''' The list by its id when strList holds one, by its server-relative address (as
+    ''' "/sites/team/Lists/Cases") when it starts with "/", else by its title.
     ''' </summary>
     Private Function GetListByIDOrTitle(ByVal strList As String) As List
         Dim objGUID As Guid
         If Guid.TryParse(strList, objGUID) Then
             Return context.Web.Lists.GetById(objGUID)
+        End If
+        If Left(strList, 1) = "/" Then
+            Return context.Web.GetList(strList)
         End If
         Return context.Web.Lists.GetByTitle(strList)
     End Function

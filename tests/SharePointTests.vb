@@ -126,6 +126,8 @@ Public Class SharePointTests
             Assert.Equal(strHost & "sites/team/Lists/Cases/Attachments/1/report.txt", objAttachment.FileUrl)
             Assert.Equal("content of report.txt", IO.File.ReadAllText(objAttachment.FileLocalPath))
             Assert.Equal(21, objAttachment.FileSize)
+            ' Asked for by its site and address, the list need not be the connection's own.
+            Assert.Equal(objAttachment.FileUrl, Assert.Single(New cSharePointConnection(strSite).GetAttachmentsFromListItem("/sites/team/Lists/Cases", strSite, 1).Keys))
 
             Assert.True(objList.DeleteListItem(1))
             Assert.Null(objList.GetAttachmentsFromListItem(1, False, ""))

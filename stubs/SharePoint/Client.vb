@@ -319,6 +319,17 @@ Public Class Web
         Return New File With {.Ctx = Ctx, .strUrl = New Uri(New Uri(strUrl), serverRelativeUrl).AbsoluteUri}
     End Function
 
+    ''' <summary>
+    ''' The list whose folder has this server-relative address.
+    ''' </summary>
+    Public Function GetList(strUrl As String) As List
+        Return New List(Me, Function()
+                                Dim strFound As String = ListFolders().FirstOrDefault(Function(d) String.Equals(RelativeUrl() & "/Lists/" & Path.GetFileName(d), strUrl.TrimEnd("/"c), StringComparison.OrdinalIgnoreCase))
+                                If strFound Is Nothing Then Throw Fault("File Not Found.", "System.IO.FileNotFoundException", -2147024894)
+                                Return strFound
+                            End Function)
+    End Function
+
     Friend Function ListFolders() As String()
         Dim strLists As String = Path.Combine(Location(), "Lists")
         If Not Directory.Exists(strLists) Then Return {}
