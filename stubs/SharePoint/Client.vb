@@ -324,7 +324,7 @@ Public Class Web
     ''' </summary>
     Public Function GetList(strUrl As String) As List
         Return New List(Me, Function()
-                                Dim strFound As String = ListFolders().FirstOrDefault(Function(d) String.Equals(RelativeUrl() & "/Lists/" & Path.GetFileName(d), strUrl.TrimEnd("/"c), StringComparison.OrdinalIgnoreCase))
+                                Dim strFound As String = ListFolders().FirstOrDefault(Function(d) String.Equals(New List(Me, Function() d).ServerRelativeFolder(), strUrl.TrimEnd("/"c), StringComparison.OrdinalIgnoreCase))
                                 If strFound Is Nothing Then Throw Fault("File Not Found.", "System.IO.FileNotFoundException", -2147024894)
                                 Return strFound
                             End Function)
