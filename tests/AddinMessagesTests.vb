@@ -16,9 +16,12 @@ Public Class AddinSession
     Public ReadOnly oufInbox As Outlook.MAPIFolder
 
     ''' <summary>
-    ''' Starts the add-in and waits for the end of its start-up, two seconds after Outlook's.
+    ''' Starts the add-in and waits for the end of its start-up, two seconds after Outlook's. As in
+    ''' Outlook's own process, no Redemption session is open yet: one a test of the processor left
+    ''' would read the store of that test.
     ''' </summary>
     Public Sub New()
+        objRdoSession = Nothing
         objAddin.HostApplication = oua
         objAddin.RaiseAddinInitialize()
         objAddin.RaiseOnRibbonBeforeCreate("Microsoft.Outlook.Explorer")
