@@ -29,7 +29,7 @@ Module mHost
         objAddin.RaiseAddinStartupComplete()
         objUIThread = New WindowsFormsSynchronizationContext
         Console.WriteLine("started")
-        AddHandler Application.Idle, Sub() If blnStarted AndAlso (blnRunning OrElse Dialogs() <= intDialogs) Then evtIdle.Set()
+        AddHandler Application.Idle, Sub() If blnStarted AndAlso If(blnRunning, Dialogs() > 0, Dialogs() <= intDialogs) Then evtIdle.Set()
         Dim thrInput As New Thread(AddressOf ReadCommands) With {.IsBackground = True}
         thrInput.Start()
         Application.Run()
@@ -58,6 +58,9 @@ Module mHost
 
     Private Sub Execute(objLine As Object)
         Dim strArgs() As String = Words(CStr(objLine))
+        ' A command typed while another waits in a dialog runs inside that dialog; the one waiting
+        ' goes on running once the dialog closes.
+        Dim blnOuter As Boolean = blnRunning
         intDialogs = Dialogs()
         blnRunning = True
         blnStarted = True
@@ -127,7 +130,7 @@ Module mHost
         Catch ex As Exception
             Console.WriteLine("failed: " & ex.Message)
         End Try
-        blnRunning = False
+        blnRunning = blnOuter
     End Sub
 
     ''' <summary>
