@@ -16,6 +16,7 @@ Module mHost
     Private blnStarted As Boolean
     Private blnRunning As Boolean
     Private intDialogs As Integer
+    Private blnQuit As Boolean
     ' The menu that the last "menu" command opened, until a click closes it.
     Private objOpenMenu As ADXRibbonMenu
 
@@ -121,9 +122,14 @@ Module mHost
                     Console.WriteLine("answered " & frmDialog.Text & ": " & strArgs(1))
                     AllControls(frmDialog).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = strArgs(1)).PerformClick()
                 Case "quit"
-                    objEvents.RaiseQuit()
-                    objAddin.RaiseAddinFinalize()
-                    Environment.Exit(0)
+                    ' Ends the message loops, so the add-in's own threads finish before the process
+                    ' does. Quitting inside a dialog closes it; the end of the input then ends the rest.
+                    If Not blnQuit Then
+                        blnQuit = True
+                        objEvents.RaiseQuit()
+                        objAddin.RaiseAddinFinalize()
+                    End If
+                    Application.Exit()
                 Case Else
                     Console.WriteLine("unknown command")
             End Select
